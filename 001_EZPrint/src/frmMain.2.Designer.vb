@@ -1,0 +1,57 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LabelPreviewBox As System.Windows.Forms.PictureBox
+    Friend WithEvents tbtest As System.Windows.Forms.TextBox
+    Friend WithEvents picbox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents prntDoc As System.Drawing.Printing.PrintDocument
+    Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
+    Friend WithEvents stlblone As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents stlbllocation As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents stlblstocksize As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents stlbldescr As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tmrEdit As System.Windows.Forms.Timer
+    Friend WithEvents tt As System.Windows.Forms.ToolTip
+    Friend WithEvents hhp As System.Windows.Forms.HelpProvider
+    Friend WithEvents clrDlg As System.Windows.Forms.ColorDialog
+    Friend WithEvents sfDlg As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ofDlg As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents prntDlg As System.Windows.Forms.PrintDialog
+    Friend WithEvents psDlg As System.Windows.Forms.PageSetupDialog
+    Friend WithEvents ppDlg As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents lblSign As System.Windows.Forms.Label
+    Friend WithEvents VerticalToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbtnSaveSign As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnOpenSign As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnPrSet As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnPgSetup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsPrintPreview As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnCopyAll As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnNext As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnPrev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbtnExit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents HorizontalToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbtnPlaceBC As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnEraseBC As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnRTF As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnEraseRtf As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tmrMisc As Timer
+    Friend WithEvents tsbtnEditRtf As ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+    Friend WithEvents stlblStatus As ToolStripStatusLabel
+    Friend WithEvents tsbtnMoveRtf As ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
+    Friend WithEvents tsbtnEditBC As ToolStripButton
+    Friend WithEvents ToolStripSeparator15 As ToolStripSeparator
+    Friend WithEvents tsbtnMoveBC As ToolStripButton
+    Friend WithEvents ToolStripSeparator23 As ToolStripSeparator
+    Friend WithEvents tstbSrch As ToolStripTextBox
+    Friend WithEvents ToolStripLabel3 As ToolStripLabel
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+End Class
