@@ -113,7 +113,7 @@ Partial Public Class frmMain
             pn = New Pen(Color.Black, 0.001)
             jFormat = New ImageFormat(ImageFormat.Jpeg.Guid)
             stfont = New Font("Ariel", 10)
-            img = Image.FromFile(Application.StartupPath & "\bgimages\" & CStr(dsproducts.Tables("products").Rows(productindex).Item("bgimage")))
+            img = Image.FromFile(Application.StartupPath & "/bgimages/" & CStr(dsproducts.Tables("products").Rows(productindex).Item("bgimage")))
             picbox1.Image = Nothing
             picbox1.Image = img
             picbox1.SizeMode = PictureBoxSizeMode.Zoom
@@ -318,7 +318,7 @@ Partial Public Class frmMain
         End If
 
         'always use original image
-        img = Image.FromFile(Application.StartupPath & "\bgimages\" & CStr(dsproducts.Tables("products").Rows(productindex).Item("bgimage")))
+        img = Image.FromFile(Application.StartupPath & "/bgimages/" & CStr(dsproducts.Tables("products").Rows(productindex).Item("bgimage")))
 
         For i = 0 To CInt(dsproducts.Tables("products").Rows(productindex).Item("labelrows")) - 1
             For j = 0 To CInt(dsproducts.Tables("products").Rows(productindex).Item("labelcols")) - 1

@@ -33,7 +33,7 @@ Partial Public Class frmMain
             MsgBox("Tampering with images not permitted")
             End
         End If
-        img = Image.FromFile(fname)
+        img = Image.FromFile(fname.Replace("\", "/"))
         ' labelwidth is in inches, so the image must be exactly that wide at its own resolution
         ' (e.g. 4 inches = 1200 px at 300 dpi); a mismatch only warns and loading carries on.
         If dsproducts.Tables("products").Rows(productindex)("labelwidth") <> img.Width / img.HorizontalResolution Then MsgBox("image " & dsproducts.Tables("products").Rows(productindex)("bgimage") & "  ERROR DPI wrong")

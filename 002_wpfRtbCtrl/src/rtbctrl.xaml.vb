@@ -123,7 +123,7 @@ Public Class wpfRtb
 
 
         Using stm As Stream = File.Create("c:\\downloads\\newimg.jpg")
-            Dim jpgEncoder As New Imaging.JpegBitmapEncoder
+            Dim jpgEncoder As New JpegBitmapEncoder
             jpgEncoder.QualityLevel = 90
             jpgEncoder.Frames.Add(BitmapFrame.Create(bmp))
             jpgEncoder.Save(stm)

@@ -1,0 +1,4 @@
+#LID 1033
+EZPrint
+barcode
+barcodes
