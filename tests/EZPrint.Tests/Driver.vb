@@ -1,0 +1,114 @@
+Imports System.Reflection
+
+''' <summary>
+''' Drives the real frmMain as a user would: its buttons are clicked, mouse events raised on its
+''' controls, and each modal window that opens is answered in turn by a timer that ticks inside
+''' that window's own message loop.
+''' </summary>
+Public Module Driver
+    Private ReadOnly answers As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
+    Private WithEvents poll As Timer
+    ''' <summary>The text of every message box answered, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    Public Function OpenMain() As EZPrint.frmMain
+        answers.Clear()
+        Messages.Clear()
+        Dim f As New EZPrint.frmMain
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Public Sub CloseMain(ByVal f As EZPrint.frmMain)
+        SetField(f, "ismodified", False)
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    Public Function Field(ByVal obj As Object, ByVal name As String) As Object
+        Return FindField(obj.GetType, name).GetValue(obj)
+    End Function
+
+    Public Sub SetField(ByVal obj As Object, ByVal name As String, ByVal value As Object)
+        FindField(obj.GetType, name).SetValue(obj, value)
+    End Sub
+
+    Private Function FindField(ByVal t As Type, ByVal name As String) As FieldInfo
+        Do
+            Dim fi As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If fi IsNot Nothing Then Return fi
+            t = t.BaseType
+        Loop
+    End Function
+
+    ''' <summary>Raises a control's own mouse event, as the mouse would.</summary>
+    Public Sub Mouse(ByVal c As Control, ByVal evt As String, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod("On" & evt, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
+    ''' <summary>Arms a tool and points at the item whose top left corner is at (1, 0.5) inches, so it is highlighted.</summary>
+    Public Sub Highlight(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton)
+        Dim sf As Single = CSng(Field(f, "scalefactor"))
+        tool.PerformClick()
+        Mouse(f.picbox1, "MouseMove", CInt(1 * sf) + 3, CInt(0.5 * sf) + 3)
+        Assert.True(f.RefreshPreviewBox.Visible)
+    End Sub
+
+    ''' <summary>Answers the next window of type T that opens.</summary>
+    Public Sub Answer(Of T As Form)(ByVal act As Action(Of T))
+        Enqueue(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
+    End Sub
+
+    ''' <summary>Answers the next message box with the button of that caption, and keeps its text.</summary>
+    Public Sub AnswerMsg(ByVal button As String)
+        Enqueue(Function(f) f.GetType.Name = "MessageBoxForm",
+                Sub(f)
+                    Messages.Add(CStr(Field(f, "msgbox_text")))
+                    Click(f, button)
+                End Sub)
+    End Sub
+
+    ''' <summary>Answers the next file dialog by typing the path and pressing its open/save button.</summary>
+    Public Sub AnswerFile(ByVal dlg As FileDialog, ByVal path As String)
+        Enqueue(Function(f) f Is Field(dlg, "form"),
+                Sub(f)
+                    CType(Field(dlg, "fileNameComboBox"), ComboBox).Text = path
+                    CType(Field(dlg, "openSaveButton"), Button).PerformClick()
+                End Sub)
+    End Sub
+
+    ''' <summary>Clicks the button of that caption on a form.</summary>
+    Public Sub Click(ByVal f As Control, ByVal caption As String)
+        For Each c As Control In f.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = caption Then
+                CType(c, Button).PerformClick()
+                Return
+            End If
+            Click(c, caption)
+        Next
+    End Sub
+
+    Private Sub Enqueue(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+        answers.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, act))
+        If poll Is Nothing Then poll = New Timer With {.Interval = 50}
+        poll.Start()
+    End Sub
+
+    Private Sub poll_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles poll.Tick
+        If answers.Count = 0 Then
+            poll.Stop()
+            Return
+        End If
+        Dim nxt = answers.Peek
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.Visible AndAlso nxt.Key.Invoke(f) Then
+                answers.Dequeue()
+                ' Run the answer after this tick: the timer does not tick again while a tick
+                ' runs, and an answer may open another window that needs answering.
+                f.BeginInvoke(Sub() nxt.Value.Invoke(f))
+                Return
+            End If
+        Next
+    End Sub
+End Module

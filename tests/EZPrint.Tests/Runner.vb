@@ -1,0 +1,36 @@
+Imports System.Reflection
+
+''' <summary>
+''' Runs every [Fact] of this assembly one after another on this one thread, from the folder
+''' that holds the program, as the program itself runs: Application.StartupPath is the folder of
+''' the running exe, where the data file, the pictures and the help file lie. An argument runs
+''' only the tests whose names contain it.
+''' </summary>
+Public Module Runner
+    <STAThread>
+    Public Function Main(ByVal args() As String) As Integer
+        Dim passed, failed As Integer
+        For Each t As Type In GetType(Runner).Assembly.GetTypes.Where(Function(c) c.IsPublic AndAlso c.IsClass).OrderBy(Function(c) c.Name)
+            For Each m As MethodInfo In t.GetMethods.Where(Function(x) x.IsDefined(GetType(FactAttribute), False)).OrderBy(Function(x) x.MetadataToken)
+                Dim name As String = t.Name & "." & m.Name
+                If args.Length > 0 AndAlso Not name.Contains(args(0)) Then Continue For
+                ' A window that nobody answers would wait for ever: end the run instead.
+                Dim watchdog As New Threading.Timer(Sub()
+                                                        Console.WriteLine("FAIL " & name & ": no answer within two minutes")
+                                                        Environment.Exit(2)
+                                                    End Sub, Nothing, 120000, Threading.Timeout.Infinite)
+                Try
+                    m.Invoke(Activator.CreateInstance(t), Nothing)
+                    passed += 1
+                    Console.WriteLine("PASS " & name)
+                Catch ex As TargetInvocationException
+                    failed += 1
+                    Console.WriteLine("FAIL " & name & ": " & ex.InnerException.ToString)
+                End Try
+                watchdog.Dispose()
+            Next
+        Next
+        Console.WriteLine(passed & " passed, " & failed & " failed")
+        Return If(failed = 0, 0, 1)
+    End Function
+End Module
