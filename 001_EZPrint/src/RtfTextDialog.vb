@@ -66,6 +66,16 @@ Public Class RtfTextDialog
     End Sub
 
     Private Sub RtfTextDialog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        Try
+            AddEditor()
+        Catch ex As Exception
+            ' Where WPF cannot run, the dialog closes again and the rest of the program goes on.
+            MsgBox("The text editor cannot start: " & ex.Message, MsgBoxStyle.OkOnly, "Text")
+            DialogResult = DialogResult.Cancel
+        End Try
+    End Sub
+
+    Private Sub AddEditor()
         Dim rtb As New wpfRtbCtrl.wpfRtb
         ' The control loads rtfStr when it is shown, and sizes the editor to imgSize at geo's dpi.
         rtb.rtfStr = rtf

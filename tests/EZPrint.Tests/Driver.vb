@@ -12,7 +12,6 @@ Public Module Driver
     Public ReadOnly Messages As New List(Of String)
 
     Public Function OpenMain() As EZPrint.frmMain
-        answers.Clear()
         Messages.Clear()
         Dim f As New EZPrint.frmMain
         f.Show()
@@ -21,9 +20,12 @@ Public Module Driver
     End Function
 
     Public Sub CloseMain(ByVal f As EZPrint.frmMain)
+        Dim unused As Integer = answers.Count
+        answers.Clear()
         SetField(f, "ismodified", False)
         f.Close()
         f.Dispose()
+        Assert.Equal(0, unused)
     End Sub
 
     Public Function Field(ByVal obj As Object, ByVal name As String) As Object
@@ -44,7 +46,12 @@ Public Module Driver
 
     ''' <summary>Raises a control's own mouse event, as the mouse would.</summary>
     Public Sub Mouse(ByVal c As Control, ByVal evt As String, ByVal x As Integer, ByVal y As Integer)
-        GetType(Control).GetMethod("On" & evt, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+        Raise(c, evt, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    ''' <summary>Raises an event of a control or tool strip item through its own On... method.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal evt As String, ByVal e As EventArgs)
+        target.GetType.GetMethod("On" & evt, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType}, Nothing).Invoke(target, {e})
     End Sub
 
     ''' <summary>Arms a tool and points at the item whose top left corner is at (1, 0.5) inches, so it is highlighted.</summary>
@@ -61,10 +68,11 @@ Public Module Driver
     End Sub
 
     ''' <summary>Answers the next message box with the button of that caption, and keeps its text.</summary>
-    Public Sub AnswerMsg(ByVal button As String)
+    Public Sub AnswerMsg(ByVal button As String, Optional ByVal echo As Boolean = False)
         Enqueue(Function(f) f.GetType.Name = "MessageBoxForm",
                 Sub(f)
                     Messages.Add(CStr(Field(f, "msgbox_text")))
+                    If echo Then Console.WriteLine(Messages.Last)
                     Click(f, button)
                 End Sub)
     End Sub

@@ -24,6 +24,17 @@ Public Class ImageTests
         Return CType(f.picbox1.Image, Bitmap).GetPixel(CInt(x * 100), CInt(y * 100))
     End Function
 
+    ''' <summary>Whether the label shows the colour anywhere in the region, in inches.</summary>
+    Friend Shared Function Shows(ByVal f As EZPrint.frmMain, ByVal c As Color, ByVal x As Double, ByVal y As Double, ByVal w As Double, ByVal h As Double) As Boolean
+        Dim bmp = CType(f.picbox1.Image, Bitmap)
+        For px As Integer = CInt(x * 100) To CInt((x + w) * 100) - 1
+            For py As Integer = CInt(y * 100) To CInt((y + h) * 100) - 1
+                If bmp.GetPixel(px, py).ToArgb = c.ToArgb Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
     <Fact>
     Public Sub PlaceDrawsThePictureOnTheLabel()
         Dim f = OpenMain()

@@ -9,6 +9,7 @@ Imports System.Reflection
 Public Module Runner
     <STAThread>
     Public Function Main(ByVal args() As String) As Integer
+        If args.Length = 2 AndAlso args(0) = "--child" Then Return Ending.Run(args(1))
         Dim passed, failed As Integer
         For Each t As Type In GetType(Runner).Assembly.GetTypes.Where(Function(c) c.IsPublic AndAlso c.IsClass).OrderBy(Function(c) c.Name)
             For Each m As MethodInfo In t.GetMethods.Where(Function(x) x.IsDefined(GetType(FactAttribute), False)).OrderBy(Function(x) x.MetadataToken)
