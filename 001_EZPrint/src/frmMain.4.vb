@@ -506,7 +506,7 @@ Partial Public Class frmMain
 
                 ' A For loop's upper bound is fixed when the loop starts. This live check against
                 ' imgCnt is what ends the loop as erasing shrinks the count.
-                If x >= imgCnt - 1 Then
+                If x >= imgCnt Then
                     Exit For
                 End If
                 If imgBoxs(x).col <> isignCol Or imgBoxs(x).row <> isignRow Then
@@ -546,7 +546,7 @@ Partial Public Class frmMain
             For x = 0 To bcCnt - 1
                 ' This has the same live bound check as the image loop, because eraseoneBC changes
                 ' bcCnt while the loop runs.
-                If x >= bcCnt - 1 Then
+                If x >= bcCnt Then
                     Exit For
                 End If
                 If bcodes(x).col <> isignCol Or bcodes(x).row <> isignRow Then
@@ -584,7 +584,7 @@ Partial Public Class frmMain
 
                 ' This has the same live bound check, because eraseoneRTF changes rtfCnt during
                 ' the loop.
-                If x >= rtfCnt - 1 Then
+                If x >= rtfCnt Then
                     Exit For
                 End If
 

@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' that window's own message loop.
 ''' </summary>
 Public Module Driver
-    Private ReadOnly answers As New Queue(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
+    Private ReadOnly answers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private WithEvents poll As Timer
     ''' <summary>The text of every message box answered, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
@@ -98,7 +98,7 @@ Public Module Driver
     End Sub
 
     Private Sub Enqueue(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
-        answers.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, act))
+        answers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(match, act))
         If poll Is Nothing Then poll = New Timer With {.Interval = 50}
         poll.Start()
     End Sub
@@ -108,15 +108,17 @@ Public Module Driver
             poll.Stop()
             Return
         End If
-        Dim nxt = answers.Peek
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If f.Visible AndAlso nxt.Key.Invoke(f) Then
-                answers.Dequeue()
-                ' Run the answer after this tick: the timer does not tick again while a tick
-                ' runs, and an answer may open another window that needs answering.
-                f.BeginInvoke(Sub() nxt.Value.Invoke(f))
-                Return
-            End If
+        ' The first answer, in the order given, that fits a window now open.
+        For Each nxt In answers
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                If f.Visible AndAlso nxt.Key.Invoke(f) Then
+                    answers.Remove(nxt)
+                    ' Run the answer after this tick: the timer does not tick again while a tick
+                    ' runs, and an answer may open another window that needs answering.
+                    f.BeginInvoke(Sub() nxt.Value.Invoke(f))
+                    Return
+                End If
+            Next
         Next
     End Sub
 End Module
