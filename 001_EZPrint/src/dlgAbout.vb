@@ -6,16 +6,17 @@ Public Class dlgAbout
     Friend WithEvents btnOK As New Button
 
     Public Sub New()
+        Dim info As New ApplicationServices.AssemblyInfo(GetType(dlgAbout).Assembly)
         lblAbout.AutoSize = True
         lblAbout.Dock = DockStyle.Fill
         lblAbout.Padding = New Padding(12)
-        lblAbout.Text = My.Application.Info.Title & vbCrLf & "Version " & My.Application.Info.Version.ToString & vbCrLf & vbCrLf & My.Application.Info.Description
+        lblAbout.Text = info.Title & vbCrLf & "Version " & info.Version.ToString & vbCrLf & vbCrLf & info.Description
         btnOK.Text = "OK"
         btnOK.Dock = DockStyle.Bottom
         btnOK.DialogResult = DialogResult.OK
         Controls.Add(lblAbout)
         Controls.Add(btnOK)
-        Text = "About " & My.Application.Info.Title
+        Text = "About " & info.Title
         AutoSize = True
         AutoSizeMode = AutoSizeMode.GrowAndShrink
         FormBorderStyle = FormBorderStyle.FixedDialog
