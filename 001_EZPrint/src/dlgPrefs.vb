@@ -24,14 +24,15 @@ Public Class dlgPrefs
         btnCancel.DialogResult = DialogResult.Cancel
         grid.Controls.Add(New Label With {.Text = "Printer feeds stock at", .AutoSize = True, .Anchor = AnchorStyles.Left}, 0, 0)
         grid.Controls.Add(cbPrinterType, 1, 0)
+        Dim row As Integer = 1
         For Each chk As CheckBox In {chkUseLetter, chkMoveToTail90, chkMoveToTail270}
             chk.AutoSize = True
-            grid.Controls.Add(chk, 0, grid.RowCount)
+            grid.Controls.Add(chk, 0, row)
             grid.SetColumnSpan(chk, 2)
-            grid.RowCount += 1
+            row += 1
         Next
-        grid.Controls.Add(btnOK, 0, grid.RowCount)
-        grid.Controls.Add(btnCancel, 1, grid.RowCount)
+        grid.Controls.Add(btnOK, 0, row)
+        grid.Controls.Add(btnCancel, 1, row)
         Controls.Add(grid)
         Text = "Preferences"
         AutoSize = True

@@ -19,13 +19,15 @@ Public Module Driver
         Return f
     End Function
 
+    ''' <summary>How many answers were given for windows that never opened; the runner fails a test that leaves any.</summary>
+    Public Unanswered As Integer
+
     Public Sub CloseMain(ByVal f As EZPrint.frmMain)
-        Dim unused As Integer = answers.Count
+        Unanswered += answers.Count
         answers.Clear()
         SetField(f, "ismodified", False)
         f.Close()
         f.Dispose()
-        Assert.Equal(0, unused)
     End Sub
 
     Public Function Field(ByVal obj As Object, ByVal name As String) As Object
@@ -63,8 +65,8 @@ Public Module Driver
     End Sub
 
     ''' <summary>Answers the next window of type T that opens.</summary>
-    Public Sub Answer(Of T As Form)(ByVal act As Action(Of T))
-        Enqueue(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
+    Public Sub Answer(Of T As Form)(ByVal act As Action(Of T), Optional ByVal ready As Func(Of T, Boolean) = Nothing)
+        Enqueue(Function(f) TypeOf f Is T AndAlso (ready Is Nothing OrElse ready(CType(f, T))), Sub(f) act(CType(f, T)))
     End Sub
 
     ''' <summary>Answers the next message box with the button of that caption, and keeps its text.</summary>
@@ -83,6 +85,15 @@ Public Module Driver
                 Sub(f)
                     CType(Field(dlg, "fileNameComboBox"), ComboBox).Text = path
                     CType(Field(dlg, "openSaveButton"), Button).PerformClick()
+                End Sub)
+    End Sub
+
+    ''' <summary>Answers the next print or page setup dialog: first the given step, then its OK button.</summary>
+    Public Sub AnswerDialog(ByVal dlg As CommonDialog, ByVal okButton As String, Optional ByVal before As Action = Nothing)
+        Enqueue(Function(f) f Is Field(dlg, "form"),
+                Sub(f)
+                    If before IsNot Nothing Then before()
+                    CType(Field(dlg, okButton), Button).PerformClick()
                 End Sub)
     End Sub
 
@@ -108,6 +119,7 @@ Public Module Driver
             poll.Stop()
             Return
         End If
+        If Environment.GetEnvironmentVariable("EZDEBUG") IsNot Nothing Then Console.WriteLine(String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType.Name & x.Visible)))
         ' The first answer, in the order given, that fits a window now open.
         For Each nxt In answers
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -115,7 +127,14 @@ Public Module Driver
                     answers.Remove(nxt)
                     ' Run the answer after this tick: the timer does not tick again while a tick
                     ' runs, and an answer may open another window that needs answering.
-                    f.BeginInvoke(Sub() nxt.Value.Invoke(f))
+                    f.BeginInvoke(Sub()
+                                      Try
+                                          nxt.Value.Invoke(f)
+                                      Catch ex As Exception
+                                          Console.WriteLine("answer failed: " & ex.ToString)
+                                          Throw
+                                      End Try
+                                  End Sub)
                     Return
                 End If
             Next

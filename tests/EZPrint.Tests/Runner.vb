@@ -20,13 +20,15 @@ Public Module Runner
                                                         Console.WriteLine("FAIL " & name & ": no answer within two minutes")
                                                         Environment.Exit(2)
                                                     End Sub, Nothing, 120000, Threading.Timeout.Infinite)
+                Unanswered = 0
                 Try
                     m.Invoke(Activator.CreateInstance(t), Nothing)
+                    Assert.True(Unanswered = 0, Unanswered & " window(s) expected did not open")
                     passed += 1
                     Console.WriteLine("PASS " & name)
-                Catch ex As TargetInvocationException
+                Catch ex As Exception
                     failed += 1
-                    Console.WriteLine("FAIL " & name & ": " & ex.InnerException.ToString)
+                    Console.WriteLine("FAIL " & name & ": " & If(ex.InnerException, ex).ToString)
                 End Try
                 watchdog.Dispose()
             Next
