@@ -7,16 +7,13 @@ Public Class BarcodeTests
 
     ''' <summary>Drags a barcode region from (1, 0.5) to (2.5, 1.25) inches on the label and answers the dialog.</summary>
     Friend Shared Sub Place(ByVal f As EZPrint.frmMain, ByVal value As String)
-        Dim sf As Single = CSng(Field(f, "scalefactor"))
-        f.tsbtnPlaceBC.PerformClick()
-        Mouse(f.picbox1, "MouseDown", CInt(1 * sf), CInt(0.5 * sf))
         Answer(Of EZPrint.dlgMkBarCode)(Sub(d)
                                              Assert.Equal(1.5D, Math.Round(d.nudWidth.Value, 2))
                                              Assert.Equal(0.75D, Math.Round(d.nudHeight.Value, 2))
                                              d.tbValue.Text = value
                                              d.btnOK.PerformClick()
                                          End Sub)
-        Mouse(f.picbox1, "MouseUp", CInt(2.5 * sf), CInt(1.25 * sf))
+        Drag(f, f.tsbtnPlaceBC, 1.5, 0.75)
     End Sub
 
     <Fact>
@@ -101,9 +98,6 @@ Public Class BarcodeTests
     Public Sub AValueTheEncodingCannotTakeIsRefused()
         Dim f = OpenMain()
         Try
-            Dim sf As Single = CSng(Field(f, "scalefactor"))
-            f.tsbtnPlaceBC.PerformClick()
-            Mouse(f.picbox1, "MouseDown", CInt(1 * sf), CInt(0.5 * sf))
             Answer(Of EZPrint.dlgMkBarCode)(Sub(d)
                                                  d.cbEncoding.Text = "EAN13"
                                                  d.tbValue.Text = "ABC"
@@ -111,7 +105,7 @@ Public Class BarcodeTests
                                              End Sub)
             AnswerMsg("OK")
             Answer(Of EZPrint.dlgMkBarCode)(Sub(d) d.btnCancel.PerformClick())
-            Mouse(f.picbox1, "MouseUp", CInt(2.5 * sf), CInt(1.25 * sf))
+            Drag(f, f.tsbtnPlaceBC, 1.5, 0.75)
             Assert.StartsWith("This value cannot be encoded as EAN13", Messages.Single)
             Assert.Equal(0, Field(f, "bcCnt"))
         Finally

@@ -56,6 +56,14 @@ Public Module Driver
         target.GetType.GetMethod("On" & evt, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType}, Nothing).Invoke(target, {e})
     End Sub
 
+    ''' <summary>Arms a placing tool and drags a region of w x h inches from (1, 0.5) inches on the label.</summary>
+    Public Sub Drag(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton, ByVal w As Double, ByVal h As Double)
+        Dim sf As Single = CSng(Field(f, "scalefactor"))
+        tool.PerformClick()
+        Mouse(f.picbox1, "MouseDown", CInt(1 * sf), CInt(0.5 * sf))
+        Mouse(f.picbox1, "MouseUp", CInt((1 + w) * sf), CInt((0.5 + h) * sf))
+    End Sub
+
     ''' <summary>Arms a tool and points at the item whose top left corner is at (1, 0.5) inches, so it is highlighted.</summary>
     Public Sub Highlight(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton)
         Dim sf As Single = CSng(Field(f, "scalefactor"))

@@ -3,16 +3,13 @@ Public Class ImageTests
 
     ''' <summary>Drags an image region from (1, 0.5) to (1.5, 1) inches and chooses the red picture.</summary>
     Friend Shared Sub Place(ByVal f As EZPrint.frmMain)
-        Dim sf As Single = CSng(Field(f, "scalefactor"))
-        f.tsbtnImage.PerformClick()
-        Mouse(f.picbox1, "MouseDown", CInt(1 * sf), CInt(0.5 * sf))
         Answer(Of EZPrint.dlgImg)(Sub(d)
                                       Assert.Equal(0.5, CDbl(d.tbImgWidth.Text), 2)
                                       AnswerFile(d.ofdImg, RedPicture)
                                       d.btnPicture.PerformClick()
                                       d.btnOK.PerformClick()
                                   End Sub)
-        Mouse(f.picbox1, "MouseUp", CInt(1.5 * sf), CInt(1 * sf))
+        Drag(f, f.tsbtnImage, 0.5, 0.5)
     End Sub
 
     Private Shared Function First(ByVal f As EZPrint.frmMain) As EZPrint.frmMain.imgbox

@@ -11,6 +11,11 @@ Public Module Runner
     Public Function Main(ByVal args() As String) As Integer
         If args.Length = 2 AndAlso args(0) = "--child" Then Return Ending.Run(args(1))
         Dim passed, failed As Integer
+        ' Each run starts with no settings kept by an earlier one.
+        Try
+            DeleteSetting(Application.ProductName)
+        Catch ex As ArgumentException
+        End Try
         For Each t As Type In GetType(Runner).Assembly.GetTypes.Where(Function(c) c.IsPublic AndAlso c.IsClass).OrderBy(Function(c) c.Name)
             For Each m As MethodInfo In t.GetMethods.Where(Function(x) x.IsDefined(GetType(FactAttribute), False)).OrderBy(Function(x) x.MetadataToken)
                 Dim name As String = t.Name & "." & m.Name

@@ -56,11 +56,8 @@ Public Class TextTests
     Public Sub PlacingTextFailsAloneWhereWpfCannotRun()
         Dim f = OpenMain()
         Try
-            Dim sf As Single = CSng(Field(f, "scalefactor"))
-            f.tsbtnRTF.PerformClick()
-            Mouse(f.picbox1, "MouseDown", CInt(1 * sf), CInt(0.5 * sf))
             AnswerMsg("OK")
-            Mouse(f.picbox1, "MouseUp", CInt(2.5 * sf), CInt(1.25 * sf))
+            Drag(f, f.tsbtnRTF, 1.5, 0.75)
             Assert.StartsWith("The text editor cannot start", Messages.Single)
             Assert.Equal(0, Field(f, "rtfCnt"))
             BarcodeTests.Place(f, "EZ-1")
