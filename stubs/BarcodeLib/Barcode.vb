@@ -63,14 +63,17 @@ Public Class Barcode
         End If
         Dim lblHeight As Integer = If(IncludeLabel, LabelFont.Height, 0)
         If h - lblHeight < 1 Then Throw New ArgumentException("The picture is too small for the barcode.")
+        ' One pixel a module, widened below by a whole number so the bars stay sharp.
         Dim writer As New BarcodeWriter With {.Format = Formats(iType),
-            .Options = New EncodingOptions With {.Width = w, .Height = h - lblHeight, .PureBarcode = True, .Margin = 0}}
+            .Options = New EncodingOptions With {.Width = 1, .Height = h - lblHeight, .PureBarcode = True, .Margin = 0}}
         Dim bars As Bitmap = writer.Write(data)
-        Dim barsWidth As Integer = Math.Min(bars.Width, w)
+        If bars.Width > w Then Throw New ArgumentException("The barcode needs a picture at least " & bars.Width & " pixels across.")
+        Dim barsWidth As Integer = bars.Width * (w \ bars.Width)
         Dim bmp As New Bitmap(w, h)
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
+            g.PixelOffsetMode = Drawing2D.PixelOffsetMode.Half
             Dim x As Integer = 0
             If Alignment = AlignmentPositions.CENTER Then x = (w - barsWidth) \ 2
             If Alignment = AlignmentPositions.RIGHT Then x = w - barsWidth
