@@ -16,9 +16,9 @@ Public Class dlgPrefs
         Dim grid As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .AutoSize = True}
         cbPrinterType.DropDownStyle = ComboBoxStyle.DropDownList
         cbPrinterType.Items.AddRange(New Object() {"default", "left", "center", "right"})
-        chkUseLetter.Text = "Print on letter paper"
-        chkMoveToTail90.Text = "Move landscape stock to the tail (turned right)"
-        chkMoveToTail270.Text = "Move landscape stock to the tail (turned left)"
+        chkUseLetter.Text = "Letter paper"
+        chkMoveToTail90.Text = "Move to tail (90)"
+        chkMoveToTail270.Text = "Move to tail (270)"
         btnOK.Text = "OK"
         btnCancel.Text = "Cancel"
         btnCancel.DialogResult = DialogResult.Cancel
