@@ -112,4 +112,23 @@ Public Class BarcodeTests
             CloseMain(f)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ToolsSayWhenThereIsNoBarcodeToWorkOn()
+        Dim f = OpenMain()
+        Try
+            AnswerMsg("OK")
+            f.tsbtnEditBC.PerformClick()
+            Place(f, "EZ-1")
+            f.tsbtnNext.PerformClick()
+            AnswerMsg("OK")
+            f.tsbtnMoveBC.PerformClick()
+            AnswerMsg("OK")
+            f.tsbtnEraseBC.PerformClick()
+            Assert.Equal({"No barcodes to edit", "no barcodes to move on this label", "no barcodes to erase on this label"}, Messages)
+            Assert.False(f.tsbtnEditBC.Checked Or f.tsbtnMoveBC.Checked Or f.tsbtnEraseBC.Checked)
+        Finally
+            CloseMain(f)
+        End Try
+    End Sub
 End Class
