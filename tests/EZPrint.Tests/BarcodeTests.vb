@@ -22,7 +22,7 @@ Public Class BarcodeTests
         Try
             Place(f, "EZ-12345")
             Assert.Equal(1, Field(f, "bcCnt"))
-            Dim bc = CType(Field(f, "bcodes"), EZPrint.frmMain.bcode())(0)
+            Dim bc = First(f)
             Assert.Equal("EZ-12345", bc.Value)
             Assert.Equal(450, bc.Image.Width)
             Dim r = Decode(bc.Image)
@@ -66,11 +66,10 @@ Public Class BarcodeTests
     Public Sub MoveDrawsItAtTheSecondClick()
         Dim f = OpenMain()
         Try
-            Dim sf As Single = CSng(Field(f, "scalefactor"))
             Place(f, "EZ-12345")
             Highlight(f, f.tsbtnMoveBC)
             Mouse(f.RefreshPreviewBox, "MouseClick", 2, 2)
-            Mouse(f.picbox1, "MouseClick", CInt(0.25 * sf), CInt(1 * sf))
+            MouseAt(f, "MouseClick", 0.25, 1)
             Assert.Equal(0.25, First(f).Left, 2)
             Assert.Equal(1, First(f).Top, 2)
             Assert.False(f.tsbtnMoveBC.Checked)

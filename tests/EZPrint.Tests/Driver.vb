@@ -56,19 +56,23 @@ Public Module Driver
         target.GetType.GetMethod("On" & evt, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType}, Nothing).Invoke(target, {e})
     End Sub
 
-    ''' <summary>Arms a placing tool and drags a region of w x h inches from (1, 0.5) inches on the label.</summary>
-    Public Sub Drag(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton, ByVal w As Double, ByVal h As Double)
+    ''' <summary>Raises a mouse event on the label at (x, y) inches.</summary>
+    Public Sub MouseAt(ByVal f As EZPrint.frmMain, ByVal evt As String, ByVal x As Double, ByVal y As Double)
         Dim sf As Single = CSng(Field(f, "scalefactor"))
-        tool.PerformClick()
-        Mouse(f.picbox1, "MouseDown", CInt(1 * sf), CInt(0.5 * sf))
-        Mouse(f.picbox1, "MouseUp", CInt((1 + w) * sf), CInt((0.5 + h) * sf))
+        Mouse(f.picbox1, evt, CInt(x * sf), CInt(y * sf))
     End Sub
 
-    ''' <summary>Arms a tool and points at the item whose top left corner is at (1, 0.5) inches, so it is highlighted.</summary>
-    Public Sub Highlight(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton)
-        Dim sf As Single = CSng(Field(f, "scalefactor"))
+    ''' <summary>Arms a placing tool and drags a region of w x h inches from (1, 0.5) inches on the label.</summary>
+    Public Sub Drag(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton, ByVal w As Double, ByVal h As Double)
         tool.PerformClick()
-        Mouse(f.picbox1, "MouseMove", CInt(1 * sf) + 3, CInt(0.5 * sf) + 3)
+        MouseAt(f, "MouseDown", 1, 0.5)
+        MouseAt(f, "MouseUp", 1 + w, 0.5 + h)
+    End Sub
+
+    ''' <summary>Arms a tool and points just inside the item whose top left corner is at (x, y) inches, so it is highlighted.</summary>
+    Public Sub Highlight(ByVal f As EZPrint.frmMain, ByVal tool As ToolStripButton, Optional ByVal x As Double = 1, Optional ByVal y As Double = 0.5)
+        tool.PerformClick()
+        MouseAt(f, "MouseMove", x + 0.01, y + 0.01)
         Assert.True(f.RefreshPreviewBox.Visible)
     End Sub
 

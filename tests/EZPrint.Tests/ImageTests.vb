@@ -72,11 +72,10 @@ Public Class ImageTests
     Public Sub MoveDrawsItAtTheSecondClick()
         Dim f = OpenMain()
         Try
-            Dim sf As Single = CSng(Field(f, "scalefactor"))
             Place(f)
             Highlight(f, f.tsbtnMoveImage)
             Mouse(f.RefreshPreviewBox, "MouseClick", 2, 2)
-            Mouse(f.picbox1, "MouseClick", CInt(2 * sf), CInt(1 * sf))
+            MouseAt(f, "MouseClick", 2, 1)
             Assert.Equal(2, First(f).Left, 2)
             Assert.Equal(Color.Red.ToArgb, ColourAt(f, 2.25, 1.25).ToArgb)
             Assert.Equal(Color.White.ToArgb, ColourAt(f, 1.25, 0.75).ToArgb)
