@@ -428,8 +428,11 @@ Partial Public Class frmMain
 
             setupPrinter()
 
+            ' The preview puts its own print controller on prntDoc; the next print gets the old one back.
+            Dim keptController As Printing.PrintController = prntDoc.PrintController
             ppDlg.WindowState = FormWindowState.Maximized
             ppDlg.ShowDialog()
+            prntDoc.PrintController = keptController
 
             ScreenUpdate()
 
@@ -739,13 +742,14 @@ Partial Public Class frmMain
             ' The % on both sides matches the text anywhere in the product name.
             searchStatement = "Select * from products where product like '%" & tstbSrch.Text.Replace("'", "''") & "%'"
             ' allowEvents stays False while the department and template are set from the search
-            ' result. It is set back to True only after both are set.
+            ' result. It is set back to True after both are set, or at once when nothing matches.
             allowEvents = False
 
             dsSrch = FetchSearchData(searchStatement, strfn)
 
             If dsSrch.Tables("products").Rows.Count = 0 Then
                 MsgBox("no such card")
+                allowEvents = True
                 Exit Sub
             End If
 

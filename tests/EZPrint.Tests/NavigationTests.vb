@@ -69,13 +69,16 @@ Public Class NavigationTests
     Public Sub SearchSelectsTheDepartmentAndTemplate()
         Dim f = OpenMain()
         Try
+            AnswerMsg("OK")
+            Search(f, "no such thing")
+            Assert.Equal("no such card", Messages.Single)
+            ' Nothing was set, so the template on screen still answers.
+            f.tsbtnNext.PerformClick()
+            Assert.Equal("2 of 4", f.lblSign.Text)
             Search(f, "4X6")
             Assert.Equal("Shipping", f.tscbDepts.Text)
             Assert.Equal("Shipping label 4x6", f.tscbTemplates.Text)
             Assert.Equal("1 of 1", f.lblSign.Text)
-            AnswerMsg("OK")
-            Search(f, "no such thing")
-            Assert.Equal("no such card", Messages.Single)
         Finally
             CloseMain(f)
         End Try

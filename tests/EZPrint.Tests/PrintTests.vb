@@ -16,6 +16,7 @@ Public Class PrintTests
             If pdf IsNot Nothing AndAlso Process.Start(New ProcessStartInfo("pdfinfo", """" & pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}).StandardOutput.ReadToEnd.Contains("Pages:") Then Exit For
             Threading.Thread.Sleep(100)
         Next
+        Assert.True(pdf IsNot Nothing, "no page reached the printer")
         Dim png As String = Path.Combine(Path.GetTempPath, "ezprint-page")
         Process.Start(New ProcessStartInfo("pdftoppm", "-r 100 -png -singlefile """ & pdf & """ " & png) With {.UseShellExecute = False}).WaitForExit()
         Return New Bitmap(New MemoryStream(File.ReadAllBytes(png & ".png")))
@@ -90,6 +91,21 @@ Public Class PrintTests
             Assert.Equal(Color.White.ToArgb, Pixel(page, 0.1, 0.1).ToArgb)
         Finally
             DeleteSetting(Application.ProductName, "6x4")
+            CloseMain(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintAfterAPreviewStillReachesThePrinter()
+        Dim f = RedOnEveryLabel("Price card")
+        Try
+            Previewed(f)
+            Dim page = Printed(Sub()
+                                   AnswerDialog(f.prntDlg, "accept_button")
+                                   f.tsbtnPrint.PerformClick()
+                               End Sub)
+            Assert.True(IsRed(Pixel(page, 1.25, 0.75)))
+        Finally
             CloseMain(f)
         End Try
     End Sub
