@@ -22,6 +22,14 @@ Public Class PrintTests
         Return New Bitmap(New MemoryStream(File.ReadAllBytes(png & ".png")))
     End Function
 
+    ''' <summary>The page that the Print button prints, its print dialog answered OK.</summary>
+    Private Shared Function PrintedByTheButton(ByVal f As EZPrint.frmMain) As Bitmap
+        Return Printed(Sub()
+                           AnswerDialog(f.prntDlg, "accept_button")
+                           f.tsbtnPrint.PerformClick()
+                       End Sub)
+    End Function
+
     ''' <summary>The first page of the print preview, drawn at 96 pixels an inch.</summary>
     Private Shared Function Previewed(ByVal f As EZPrint.frmMain) As Bitmap
         Dim png As New MemoryStream
@@ -78,10 +86,7 @@ Public Class PrintTests
         Try
             SaveSetting(Application.ProductName, "6x4", "dxcal", "0.5")
             SaveSetting(Application.ProductName, "6x4", "dycal", "0.25")
-            Dim page = Printed(Sub()
-                                   AnswerDialog(f.prntDlg, "accept_button")
-                                   f.tsbtnPrint.PerformClick()
-                               End Sub)
+            Dim page = PrintedByTheButton(f)
             For row As Integer = 0 To 1
                 For col As Integer = 0 To 1
                     Assert.True(IsRed(Pixel(page, col * 3 + 1.25 + 0.5, row * 2 + 0.75 - 0.25)))
@@ -100,10 +105,7 @@ Public Class PrintTests
         Dim f = RedOnEveryLabel("Price card")
         Try
             Previewed(f)
-            Dim page = Printed(Sub()
-                                   AnswerDialog(f.prntDlg, "accept_button")
-                                   f.tsbtnPrint.PerformClick()
-                               End Sub)
+            Dim page = PrintedByTheButton(f)
             Assert.True(IsRed(Pixel(page, 1.25, 0.75)))
         Finally
             CloseMain(f)
