@@ -139,14 +139,15 @@ Partial Public Class frmMain
     ''' readers can keep it open while it is hashed.
     ''' </summary>
     Public Function md5sum(ByVal fn As String) As String
-        Dim md5obj As New MD5CryptoServiceProvider
-        Dim fsIn As New FileStream(fn, FileMode.Open, _
-                                FileAccess.Read, FileShare.Read, 8192)
         Dim hash() As Byte
 
         ' ComputeHash reads the stream to its end, and the Hash property then holds that result.
-        md5obj.ComputeHash(fsIn)
-        hash = md5obj.Hash
+        ' The file is closed and the hash object disposed even when reading fails.
+        Using md5obj As New MD5CryptoServiceProvider, fsIn As New FileStream(fn, FileMode.Open, _
+                                FileAccess.Read, FileShare.Read, 8192)
+            md5obj.ComputeHash(fsIn)
+            hash = md5obj.Hash
+        End Using
 
         Dim sb As New StringBuilder
         Dim b As Byte
@@ -157,8 +158,6 @@ Partial Public Class frmMain
         Next
         Dim mymd5 As String
         mymd5 = sb.ToString()
-
-        fsIn.Close()
 
         Return mymd5
 

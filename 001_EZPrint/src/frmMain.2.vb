@@ -9,8 +9,8 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Returns departments sorted by name; if opening or filling fails, the DataSet may have no
-    ''' departments table.
+    ''' Returns departments sorted by name; if opening or filling fails, a message box is shown and
+    ''' the DataSet may have no departments table.
     ''' </summary>
     Public Function FetchDeptData(ByVal FileName As String) As DataSet
 
@@ -26,6 +26,7 @@ Partial Public Class frmMain
             DbAdpt.Fill(objDataSet, "departments")
             DbConnection.Close()
         Catch oleEx As OleDbException
+            MsgBox(oleEx.Message & vbCrLf & oleEx.StackTrace)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & ex.StackTrace)
         Finally
@@ -108,11 +109,13 @@ Partial Public Class frmMain
         Dim w, h As Integer
 
         ' The background is reloaded from disk on each redraw, so elements drawn onto the previous
-        ' copy do not pile up.
+        ' copy do not pile up. The previous copy and its Graphics are disposed first.
         If allowEvents = True Then
             pn = New Pen(Color.Black, 0.001)
             jFormat = New ImageFormat(ImageFormat.Jpeg.Guid)
             stfont = New Font("Ariel", 10)
+            If grText IsNot Nothing Then grText.Dispose()
+            If picbox1.Image IsNot Nothing Then picbox1.Image.Dispose()
             img = Image.FromFile(Application.StartupPath & "/bgimages/" & CStr(dsproducts.Tables("products").Rows(productindex).Item("bgimage")))
             picbox1.Image = Nothing
             picbox1.Image = img
@@ -134,6 +137,7 @@ Partial Public Class frmMain
             ' CreateGraphics is not kept and vanishes on the next repaint.
             LabelPreviewBox.Refresh()
             'sign box
+            If grsign IsNot Nothing Then grsign.Dispose()
             grsign = LabelPreviewBox.CreateGraphics()
             Dim sleft, [stop], swidth, sheight As Integer
             tsignNum = 1
@@ -280,9 +284,9 @@ Partial Public Class frmMain
                         returnx = 0
                         returny = 0
                 End Select
-            End If
-            If GetSetting(Application.ProductName, "Main", "MoveToTail90", "False") = "True" Then
-                returnx = 11.0F - CSng(dsproducts.Tables("products").Rows(productindex).Item("stockwidth")) 'adjust for tail down
+                If GetSetting(Application.ProductName, "Main", "MoveToTail90", "False") = "True" Then
+                    returnx = 11.0F - CSng(dsproducts.Tables("products").Rows(productindex).Item("stockwidth")) 'adjust for tail down
+                End If
             End If
         Else 'bg is portrait
             Select Case pframe

@@ -58,7 +58,8 @@ Partial Public Class frmMain
         ' Screen pixels per label inch, e.g. a 400 px wide box for a 4 inch label gives 100.
         _effectiveDpi = picbox1.Width / CSng(dsproducts.Tables("products").Rows(productindex)("labelwidth"))
         ' Text drawn through grText goes straight into the preview bitmap, with coordinates in
-        ' inches.
+        ' inches. The Graphics of the previous template is disposed first.
+        If grText IsNot Nothing Then grText.Dispose()
         grText = Graphics.FromImage(picbox1.Image)
         grText.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
         grText.PageUnit = GraphicsUnit.Inch

@@ -122,10 +122,9 @@ Partial Public Class frmMain
                     bcodes(x).Image = Image.FromStream(mstm)
 
                     ' DPI is read after the image bytes because save writes it after the PNG
-                    ' block. Only barcodes carry a DPI; text and image records do not.
+                    ' block. Only barcodes carry a DPI; text and image records do not. mstm stays
+                    ' open: GDI+ reads the image from its stream for as long as the image lives.
                     bcodes(x).DPI = bwrtr.ReadInt32
-
-                    mstm.Close()
 
                 Next
 
@@ -160,7 +159,6 @@ Partial Public Class frmMain
                     Call mstm.Seek(0, SeekOrigin.Begin)
 
                     rtfs(x).Image = Image.FromStream(mstm)
-                    mstm.Close()
 
                 Next
 
@@ -191,7 +189,6 @@ Partial Public Class frmMain
                     Call mstm.Seek(0, SeekOrigin.Begin)
 
                     imgBoxs(x).Image = Image.FromStream(mstm)
-                    mstm.Close()
                 Next
 
                 bwrtr.Close()

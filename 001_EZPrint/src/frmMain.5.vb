@@ -134,6 +134,7 @@ Partial Public Class frmMain
                 End If
             Next cons2
 
+            OleDbConnection1.Close()
             MsgBox("Imported " & cntImported & " items!")
 
         End If
@@ -163,8 +164,8 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' All tool modes share this one click handler. The toolbar buttons uncheck each other, so
-    ''' normally only one block below acts on a click. Each block expects its imgEdit, rtfEdit or
-    ''' bcEdit index to point at a live item by the time of the click.
+    ''' normally only one block below acts on a click. Each block acts only once its imgEdit,
+    ''' rtfEdit or bcEdit index points at a highlighted item; a click before that does nothing.
     ''' </summary>
     Private Sub picbox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picbox1.MouseClick
         Dim op As Integer
@@ -178,7 +179,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        If tsbtnMoveImage.Checked Then
+        If tsbtnMoveImage.Checked And imgEdit <> -1 Then
             ' A move takes two clicks. The first shows a ghost of the item at preview scale, and
             ' the second places its top left corner.
             If imgEditChk = -1 Then
@@ -199,7 +200,7 @@ Partial Public Class frmMain
             End If
         End If
 
-        If tsbtnEditImage.Checked = True Then
+        If tsbtnEditImage.Checked = True And imgEdit <> -1 Then
             imgDialog = New dlgImg
             imgDialog.tbImgTop.Text = imgBoxs(imgEdit).Top
             imgDialog.tbImgLeft.Text = imgBoxs(imgEdit).Left
@@ -228,7 +229,7 @@ Partial Public Class frmMain
         End If
 
 
-        If tsbtnEraseImage.Checked = True Then
+        If tsbtnEraseImage.Checked = True And imgEdit <> -1 Then
             If MsgBox("Are you sure you wish to delete this image?", MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
                 ' Removes index imgEdit by shifting later items down one slot, e.g. with imgCnt 4
                 ' and imgEdit 1, slots 1 and 2 take items 2 and 3 and imgCnt becomes 3.
@@ -245,7 +246,7 @@ Partial Public Class frmMain
             RefreshPreviewBox.Visible = False
         End If
 
-        If tsbtnMoveRtf.Checked Then
+        If tsbtnMoveRtf.Checked And rtfEdit <> -1 Then
             If rtfEditChk = -1 Then
 
                 rtfEditChk = -2
@@ -264,7 +265,7 @@ Partial Public Class frmMain
             End If
         End If
 
-        If tsbtnMoveBC.Checked Then
+        If tsbtnMoveBC.Checked And bcEdit <> -1 Then
             If bcEditChk = -1 Then
                 bcEditChk = -2
                 stlblStatus.Text = "now click where you want the top left corner of the barcode."
@@ -281,7 +282,7 @@ Partial Public Class frmMain
             End If
         End If
 
-        If tsbtnEditRtf.CheckState = CheckState.Checked Then
+        If tsbtnEditRtf.CheckState = CheckState.Checked And rtfEdit <> -1 Then
             xrtfDialog = New RtfTextDialog
             ' The dialog renders at the screen resolution of the form's Graphics, so its image
             ' matches the preview.
@@ -315,7 +316,7 @@ Partial Public Class frmMain
             tsbtnEditRtf.CheckState = CheckState.Unchecked
         End If
 
-        If tsbtnEraseRtf.CheckState = CheckState.Checked Then
+        If tsbtnEraseRtf.CheckState = CheckState.Checked And rtfEdit <> -1 Then
             If MsgBox("Are you sure you wish to delete this Text Region?", MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
                 For x = 0 To rtfCnt - 2
                     If x >= rtfEdit Then
@@ -329,7 +330,7 @@ Partial Public Class frmMain
             tsbtnEraseRtf.CheckState = CheckState.Unchecked
             stlblStatus.Text = ""
         End If
-        If tsbtnEditBC.Checked Then
+        If tsbtnEditBC.Checked And bcEdit <> -1 Then
             trg = New dlgMkBarCode
             trg.nudWidth.Value = bcodes(bcEdit).Width
             trg.nudHeight.Value = bcodes(bcEdit).Height
@@ -368,7 +369,7 @@ Partial Public Class frmMain
             End If
         End If
 
-        If tsbtnEraseBC.CheckState = CheckState.Checked Then
+        If tsbtnEraseBC.CheckState = CheckState.Checked And bcEdit <> -1 Then
             If MsgBox("Are you sure you wish to delete this barcode?", MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
                 For x = 0 To bcCnt - 2
                     If x >= bcEdit Then

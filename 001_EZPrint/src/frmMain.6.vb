@@ -11,13 +11,13 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Handles a click on the preview, with x and y in picbox1 pixels. Every armed mode is checked
-    ''' in turn, and the display is redrawn once at the end.
+    ''' Handles a click on the preview, with x and y in picbox1 pixels. Every armed mode with a
+    ''' highlighted item is handled in turn, and the display is redrawn once at the end.
     ''' </summary>
     Private Sub picbox1_MC(x As Integer, y As Integer)
         If allowEvents Then
 
-            If tsbtnMoveImage.Checked Then
+            If tsbtnMoveImage.Checked And imgEdit <> -1 Then
                 ' Moving takes two clicks. The first click takes the item that picbox1_MM already
                 ' chose as nearest and sets the flag to -2. That stops the selection from changing
                 ' and makes the preview follow the cursor. The second click drops the item at the
@@ -39,7 +39,7 @@ Partial Public Class frmMain
                     stlblStatus.Text = ""
                 End If
             End If
-            If tsbtnEditImage.Checked Then
+            If tsbtnEditImage.Checked And imgEdit <> -1 Then
                 Dim EditImg As New dlgImg()
                 EditImg.tbImgTop.Text = imgBoxs(imgEdit).Top
                 EditImg.tbImgLeft.Text = imgBoxs(imgEdit).Left
@@ -63,7 +63,7 @@ Partial Public Class frmMain
                     RefreshPreviewBox.Visible = False
                 End If
             End If
-            If tsbtnEraseImage.Checked Then
+            If tsbtnEraseImage.Checked And imgEdit <> -1 Then
                 If MsgBox("Are you sure you wish to delete this image?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     ' Closes the gap by shifting every later image down one slot. The loop stops
                     ' at imgCnt - 2 so that i + 1 never passes the last used slot. With imgCnt 4
@@ -83,7 +83,7 @@ Partial Public Class frmMain
                 stlblStatus.Text = ""
                 RefreshPreviewBox.Visible = False
             End If
-            If tsbtnMoveRtf.Checked Then
+            If tsbtnMoveRtf.Checked And rtfEdit <> -1 Then
                 If rtfEditChk = -1 Then
                     rtfEditChk = -2
                     stlblStatus.Text = "now click where you want the top left corner of the region."
@@ -99,7 +99,7 @@ Partial Public Class frmMain
                     stlblStatus.Text = ""
                 End If
             End If
-            If tsbtnMoveBC.Checked Then
+            If tsbtnMoveBC.Checked And bcEdit <> -1 Then
                 If bcEditChk = -1 Then
                     bcEditChk = -2
                     stlblStatus.Text = "now click where you want the top left corner of the barcode."
@@ -115,7 +115,7 @@ Partial Public Class frmMain
                     stlblStatus.Text = ""
                 End If
             End If
-            If tsbtnEditRtf.CheckState = CheckState.Checked Then
+            If tsbtnEditRtf.CheckState = CheckState.Checked And rtfEdit <> -1 Then
                 Dim goEdit As New RtfTextDialog()
                 ' The dialog renders the text using the form's horizontal DPI.
                 goEdit.imgRes = grForm.DpiX
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                 RefreshPreviewBox.Visible = False
                 tsbtnEditRtf.CheckState = CheckState.Unchecked
             End If
-            If tsbtnEraseRtf.CheckState = CheckState.Checked Then
+            If tsbtnEraseRtf.CheckState = CheckState.Checked And rtfEdit <> -1 Then
                 If MsgBox("Are you sure you wish to delete this Text Region?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     For i = 0 To rtfCnt - 2
                         If i >= rtfEdit Then
@@ -159,7 +159,7 @@ Partial Public Class frmMain
                 tsbtnEraseRtf.CheckState = CheckState.Unchecked
                 stlblStatus.Text = ""
             End If
-            If tsbtnEditBC.Checked Then
+            If tsbtnEditBC.Checked And bcEdit <> -1 Then
                 Dim dlgBC As New dlgMkBarCode()
                 dlgBC.nudWidth.Value = bcodes(bcEdit).Width
                 dlgBC.nudHeight.Value = bcodes(bcEdit).Height
@@ -202,7 +202,7 @@ Partial Public Class frmMain
                     RefreshPreviewBox.Visible = False
                 End If
             End If
-            If tsbtnEraseBC.CheckState = CheckState.Checked Then
+            If tsbtnEraseBC.CheckState = CheckState.Checked And bcEdit <> -1 Then
                 If MsgBox("Are you sure you wish to delete this barcode?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     For i = 0 To bcCnt - 2
                         If i >= bcEdit Then
@@ -492,8 +492,9 @@ Partial Public Class frmMain
                 Next i
                 ' While imgEditChk is -2 an image is being carried to a new spot, so the selection
                 ' is frozen here. That way the second click in picbox1_MC places the same item
-                ' that the first click picked up.
-                If tmpEdit <> imgEdit And imgEditChk <> -2 Then
+                ' that the first click picked up. With no item in range the last highlighted one
+                ' stays highlighted.
+                If tmpEdit <> -1 And tmpEdit <> imgEdit And imgEditChk <> -2 Then
                     imgEdit = tmpEdit
                     picbox1.Refresh()
                     RefreshPreviewBox.BackgroundImage = imgBoxs(imgEdit).Image
@@ -521,7 +522,7 @@ Partial Public Class frmMain
                         End If
                     End If
                 Next i
-                If tmpEdit <> bcEdit And bcEditChk <> -2 Then
+                If tmpEdit <> -1 And tmpEdit <> bcEdit And bcEditChk <> -2 Then
                     bcEdit = tmpEdit
                     picbox1.Refresh()
                     RefreshPreviewBox.BackgroundImage = bcodes(tmpEdit).Image
@@ -549,7 +550,7 @@ Partial Public Class frmMain
                     End If
                 Next i
 
-                If tmpEdit <> rtfEdit And rtfEditChk <> -2 Then
+                If tmpEdit <> -1 And tmpEdit <> rtfEdit And rtfEditChk <> -2 Then
                     rtfEdit = tmpEdit
                     RefreshPreviewBox.BackgroundImage = rtfs(tmpEdit).Image
                     RefreshPreviewBox.Invalidate()

@@ -47,8 +47,9 @@ Partial Public Class frmMain
                 End If
             Next
             ' An EditChk value of -2 freezes the highlighted index. The move code at the end uses
-            ' the same value to make the preview follow the cursor.
-            If tmpI <> imgEdit And imgEditChk <> -2 Then
+            ' the same value to make the preview follow the cursor. With no item in range the
+            ' last highlighted one stays highlighted.
+            If tmpI <> -1 And tmpI <> imgEdit And imgEditChk <> -2 Then
                 imgEdit = tmpI
                 picbox1.Refresh()
                 'to erase
@@ -76,7 +77,7 @@ Partial Public Class frmMain
                     End If
                 End If
             Next
-            If tmpI <> bcEdit And bcEditChk <> -2 Then
+            If tmpI <> -1 And tmpI <> bcEdit And bcEditChk <> -2 Then
                 bcEdit = tmpI
                 picbox1.Refresh()
                 'to erase
@@ -101,7 +102,7 @@ Partial Public Class frmMain
                     End If
                 End If
             Next
-            If tmpI <> rtfEdit And rtfEditChk <> -2 Then
+            If tmpI <> -1 And tmpI <> rtfEdit And rtfEditChk <> -2 Then
                 rtfEdit = tmpI
                 RefreshPreviewBox.BackgroundImage = rtfs(tmpI).Image
                 RefreshPreviewBox.Invalidate()

@@ -84,6 +84,7 @@ Public Class BarcodeTests
         Try
             Place(f, "EZ-12345")
             Highlight(f, f.tsbtnEraseBC)
+            MoveFarOff(f)
             AnswerMsg("Yes")
             Mouse(f.RefreshPreviewBox, "MouseClick", 2, 2)
             Assert.Equal("Are you sure you wish to delete this barcode?", Messages.Single)

@@ -76,6 +76,14 @@ Public Module Driver
         Assert.True(f.RefreshPreviewBox.Visible)
     End Sub
 
+    ''' <summary>Moves 12 inches off the label, over it and over the highlight, as a drag off the label does: no item is in range there, and the highlight stays.</summary>
+    Public Sub MoveFarOff(ByVal f As EZPrint.frmMain)
+        MouseAt(f, "MouseMove", 12, 12)
+        Dim far As Integer = CInt(12 * CSng(Field(f, "scalefactor")))
+        Mouse(f.RefreshPreviewBox, "MouseMove", far, far)
+        Assert.True(f.RefreshPreviewBox.Visible)
+    End Sub
+
     ''' <summary>Answers the next window of type T that opens.</summary>
     Public Sub Answer(Of T As Form)(ByVal act As Action(Of T), Optional ByVal ready As Func(Of T, Boolean) = Nothing)
         Enqueue(Function(f) TypeOf f Is T AndAlso (ready Is Nothing OrElse ready(CType(f, T))), Sub(f) act(CType(f, T)))

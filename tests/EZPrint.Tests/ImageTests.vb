@@ -89,7 +89,11 @@ Public Class ImageTests
         Dim f = OpenMain()
         Try
             Place(f)
-            Highlight(f, f.tsbtnEraseImage)
+            f.tsbtnEraseImage.PerformClick()
+            MouseAt(f, "MouseClick", 2, 1.5)
+            Assert.Equal(1, Field(f, "imgCnt"))
+            MouseAt(f, "MouseMove", 1.01, 0.51)
+            MoveFarOff(f)
             AnswerMsg("Yes")
             Mouse(f.RefreshPreviewBox, "MouseClick", 2, 2)
             Assert.Equal("Are you sure you wish to delete this image?", Messages.Single)

@@ -38,6 +38,7 @@ Public Class TextTests
         Try
             OpenDesign(f, TextDesign)
             Highlight(f, f.tsbtnEraseRtf, 0.5, 0.25)
+            MoveFarOff(f)
             AnswerMsg("Yes")
             Mouse(f.RefreshPreviewBox, "MouseClick", 2, 2)
             Assert.Equal("Are you sure you wish to delete this Text Region?", Messages.Single)
