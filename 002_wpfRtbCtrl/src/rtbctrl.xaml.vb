@@ -50,9 +50,10 @@ Public Class wpfRtb
             mtx = source.CompositionTarget.TransformToDevice
         Else
             ' An element not yet in a window has no PresentationSource. A new HwndSource supplies
-            ' the system DPI matrix instead.
-            source = New HwndSource(New HwndSourceParameters())
-            mtx = source.CompositionTarget.TransformToDevice
+            ' the system DPI matrix instead, and its window is destroyed once that is read.
+            Using hwnd As New HwndSource(New HwndSourceParameters())
+                mtx = hwnd.CompositionTarget.TransformToDevice
+            End Using
         End If
 
         ' DesiredSize stays empty until the element is measured. Measuring against infinite space
@@ -67,9 +68,15 @@ Public Class wpfRtb
     End Function
     Public Function getimg() As MemoryStream
         ' ActualWidth and ActualHeight are zero until layout has run, and a zero-sized
-        ' RenderTargetBitmap throws. Call this only after the control has been shown.
+        ' RenderTargetBitmap throws. Call this only after the control has been shown. As in
+        ' UIImg, mainRTB is painted through a VisualBrush from (0,0), so the toolbar above it does
+        ' not shift it.
         Dim bmp = New RenderTargetBitmap(mainRTB.ActualWidth, mainRTB.ActualHeight, 96, 96, PixelFormats.Pbgra32)
-        bmp.Render(mainRTB)
+        Dim visual = New DrawingVisual()
+        Using context = visual.RenderOpen()
+            context.DrawRectangle(New VisualBrush(mainRTB), Nothing, New Rect(New Size(mainRTB.ActualWidth, mainRTB.ActualHeight)))
+        End Using
+        bmp.Render(visual)
 
         Dim pngEncoder = New PngBitmapEncoder()
         pngEncoder.Frames.Add(BitmapFrame.Create(bmp))
@@ -112,7 +119,12 @@ Public Class wpfRtb
     End Function
     Public Function newimg() As MemoryStream
         Dim bmp = New RenderTargetBitmap(mainRTB.ViewportWidth, mainRTB.ViewportHeight, 96, 96, PixelFormats.Pbgra32)
-        bmp.Render(mainRTB)
+        ' Painted from (0,0) through a VisualBrush, as in getimg, so the toolbar does not shift it.
+        Dim visual = New DrawingVisual()
+        Using context = visual.RenderOpen()
+            context.DrawRectangle(New VisualBrush(mainRTB), Nothing, New Rect(New Size(mainRTB.ActualWidth, mainRTB.ActualHeight)))
+        End Using
+        bmp.Render(visual)
 
         Dim pngEncoder = New PngBitmapEncoder()
         pngEncoder.Frames.Add(BitmapFrame.Create(bmp))
@@ -122,7 +134,7 @@ Public Class wpfRtb
         pngEncoder.Save(stream)
 
 
-        Using stm As Stream = File.Create("c:\\downloads\\newimg.jpg")
+        Using stm As Stream = File.Create(Path.Combine(Path.GetTempPath(), "newimg.jpg"))
             Dim jpgEncoder As New JpegBitmapEncoder
             jpgEncoder.QualityLevel = 90
             jpgEncoder.Frames.Add(BitmapFrame.Create(bmp))
