@@ -68,15 +68,10 @@ Public Class wpfRtb
     End Function
     Public Function getimg() As MemoryStream
         ' ActualWidth and ActualHeight are zero until layout has run, and a zero-sized
-        ' RenderTargetBitmap throws. Call this only after the control has been shown. As in
-        ' UIImg, mainRTB is painted through a VisualBrush from (0,0), so the toolbar above it does
-        ' not shift it.
+        ' RenderTargetBitmap throws. Call this only after the control has been shown. AtOrigin
+        ' paints mainRTB from (0,0), so the toolbar above it does not shift it.
         Dim bmp = New RenderTargetBitmap(mainRTB.ActualWidth, mainRTB.ActualHeight, 96, 96, PixelFormats.Pbgra32)
-        Dim visual = New DrawingVisual()
-        Using context = visual.RenderOpen()
-            context.DrawRectangle(New VisualBrush(mainRTB), Nothing, New Rect(New Size(mainRTB.ActualWidth, mainRTB.ActualHeight)))
-        End Using
-        bmp.Render(visual)
+        bmp.Render(AtOrigin(mainRTB))
 
         Dim pngEncoder = New PngBitmapEncoder()
         pngEncoder.Frames.Add(BitmapFrame.Create(bmp))
@@ -100,15 +95,7 @@ Public Class wpfRtb
         ' keeps the image aligned with the editor. The sizes are rounded to whole pixels at 96
         ' DPI.
         Dim bmp = New RenderTargetBitmap(width, height, 96, 96, PixelFormats.Default)
-        Dim visual = New DrawingVisual()
-
-
-        Using context = visual.RenderOpen()
-            Dim brush = New VisualBrush(elemnt)
-            context.DrawRectangle(brush, Nothing, New Rect(New Point(), New Size(width, height)))
-        End Using
-
-        bmp.Render(visual)
+        bmp.Render(AtOrigin(elemnt))
 
         Dim pngEncoder = New PngBitmapEncoder()
         pngEncoder.Frames.Add(BitmapFrame.Create(bmp))
@@ -117,14 +104,21 @@ Public Class wpfRtb
         pngEncoder.Save(stream)
         Return stream
     End Function
-    Public Function newimg() As MemoryStream
-        Dim bmp = New RenderTargetBitmap(mainRTB.ViewportWidth, mainRTB.ViewportHeight, 96, 96, PixelFormats.Pbgra32)
-        ' Painted from (0,0) through a VisualBrush, as in getimg, so the toolbar does not shift it.
+    ''' <summary>
+    ''' The element painted through a VisualBrush from (0,0) at its own size, for
+    ''' RenderTargetBitmap.Render, which would otherwise draw it at its offset inside its parent.
+    ''' </summary>
+    Private Function AtOrigin(ByVal elemnt As FrameworkElement) As DrawingVisual
         Dim visual = New DrawingVisual()
         Using context = visual.RenderOpen()
-            context.DrawRectangle(New VisualBrush(mainRTB), Nothing, New Rect(New Size(mainRTB.ActualWidth, mainRTB.ActualHeight)))
+            context.DrawRectangle(New VisualBrush(elemnt), Nothing, New Rect(New Size(elemnt.ActualWidth, elemnt.ActualHeight)))
         End Using
-        bmp.Render(visual)
+        Return visual
+    End Function
+    Public Function newimg() As MemoryStream
+        Dim bmp = New RenderTargetBitmap(mainRTB.ViewportWidth, mainRTB.ViewportHeight, 96, 96, PixelFormats.Pbgra32)
+        ' Painted from (0,0), as in getimg, so the toolbar does not shift it.
+        bmp.Render(AtOrigin(mainRTB))
 
         Dim pngEncoder = New PngBitmapEncoder()
         pngEncoder.Frames.Add(BitmapFrame.Create(bmp))
