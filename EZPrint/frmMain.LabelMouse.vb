@@ -14,14 +14,14 @@ Partial Public Class frmMain
     ''' Handles a click on the preview, with x and y in picbox1 pixels. Every armed mode with a
     ''' highlighted item is handled in turn, and the display is redrawn once at the end.
     ''' </summary>
-    Private Sub picbox1_MC(x As Integer, y As Integer)
+    Private Sub picbox1_ClickAt(x As Integer, y As Integer)
         If allowEvents Then
 
             If tsbtnMoveImage.Checked And imgEdit <> -1 Then
-                ' Moving takes two clicks. The first click takes the item that picbox1_MM already
-                ' chose as nearest and sets the flag to -2. That stops the selection from changing
-                ' and makes the preview follow the cursor. The second click drops the item at the
-                ' cursor.
+                ' Moving takes two clicks. The first click takes the item that picbox1_MoveAt
+                ' already chose as nearest and sets the flag to -2. That stops the selection from
+                ' changing and makes the preview follow the cursor. The second click drops the item
+                ' at the cursor.
                 If imgEditChk = -1 Then
                     imgEditChk = -2
                     stlblStatus.Text = "now click where you want the top left corner of the image."
@@ -440,18 +440,18 @@ Partial Public Class frmMain
             ScreenUpdate()
         End If
     End Sub
-    Private Sub pbr_MouseMove(sender As Object, e As MouseEventArgs) Handles RefreshPreviewBox.MouseMove
+    Private Sub RefreshPreviewBox_MouseMove(sender As Object, e As MouseEventArgs) Handles RefreshPreviewBox.MouseMove
         ' Converts a position inside the preview box back to picbox1 coordinates. For example,
         ' with the preview at Left 120, picbox1 at Left 20 and e.X = 5, the result is 105. Focus
         ' returns to picbox1 so later input goes there.
-        picbox1_MM(e.X + RefreshPreviewBox.Left - picbox1.Left, e.Y + RefreshPreviewBox.Top - picbox1.Top)
+        picbox1_MoveAt(e.X + RefreshPreviewBox.Left - picbox1.Left, e.Y + RefreshPreviewBox.Top - picbox1.Top)
         picbox1.Focus()
     End Sub
-    Private Sub pbr_MouseClick(sender As Object, e As MouseEventArgs) Handles RefreshPreviewBox.MouseClick
-        picbox1_MC(e.X + RefreshPreviewBox.Left - picbox1.Left, e.Y + RefreshPreviewBox.Top - picbox1.Top)
+    Private Sub RefreshPreviewBox_MouseClick(sender As Object, e As MouseEventArgs) Handles RefreshPreviewBox.MouseClick
+        picbox1_ClickAt(e.X + RefreshPreviewBox.Left - picbox1.Left, e.Y + RefreshPreviewBox.Top - picbox1.Top)
         picbox1.Focus()
     End Sub
-    Private Sub picbox1_MM(x As Integer, y As Integer)
+    Private Sub picbox1_MoveAt(x As Integer, y As Integer)
         '' added in allowevents flag.  It is possible that during a minor change, the eventhandlers slip up.
         If allowEvents Then
 
@@ -491,7 +491,7 @@ Partial Public Class frmMain
                     End If
                 Next i
                 ' While imgEditChk is -2 an image is being carried to a new spot, so the selection
-                ' is frozen here. That way the second click in picbox1_MC places the same item
+                ' is frozen here. That way the second click in picbox1_ClickAt places the same item
                 ' that the first click picked up. With no item in range the last highlighted one
                 ' stays highlighted.
                 If tmpEdit <> -1 And tmpEdit <> imgEdit And imgEditChk <> -2 Then

@@ -191,7 +191,7 @@ Partial Public Class frmMain
         End If
         ScreenUpdate()
     End Sub
-    Private Sub tscbDept_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tscbDepts.SelectedIndexChanged
+    Private Sub tscbDepts_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tscbDepts.SelectedIndexChanged
 
         Dim i As Integer
         tscbTemplates.Items.Clear()
@@ -228,7 +228,7 @@ Partial Public Class frmMain
         RefreshPreviewBox.BackgroundImage = Nothing
 
     End Sub
-    Private Sub tsbtnEraseBC_Clicked(sender As Object, e As EventArgs) Handles tsbtnEraseBC.Click
+    Private Sub tsbtnEraseBC_Click(sender As Object, e As EventArgs) Handles tsbtnEraseBC.Click
         Dim ifound As Boolean
         Dim i As Integer
         If Not allowEvents Then

@@ -729,7 +729,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub tsbtnSrch_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tstbSrch.KeyPress
+    Private Sub tstbSrch_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tstbSrch.KeyPress
         Dim searchStatement As String
 
         If e.KeyChar = ChrW(Keys.Enter) Then
