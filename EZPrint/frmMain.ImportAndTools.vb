@@ -170,7 +170,7 @@ Partial Public Class frmMain
     Private Sub picbox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picbox1.MouseClick
         Dim op As Integer
         Dim x As Integer
-        Dim trg As dlgMkBarCode
+        Dim bcDialog As dlgMkBarCode
         Dim xrtfDialog As RtfTextDialog
         Dim imgDialog As dlgImg
         '--- as the user interacts with the picture box, we need to keep the main
@@ -331,37 +331,37 @@ Partial Public Class frmMain
             stlblStatus.Text = ""
         End If
         If tsbtnEditBC.Checked And bcEdit <> -1 Then
-            trg = New dlgMkBarCode
-            trg.nudWidth.Value = bcodes(bcEdit).Width
-            trg.nudHeight.Value = bcodes(bcEdit).Height
-            trg.nudDPI.Value = bcodes(bcEdit).DPI
-            trg.chkLabel.Checked = bcodes(bcEdit).isLabeled
-            trg.tbValue.Text = bcodes(bcEdit).Value
-            trg.cbEncoding.SelectedIndex = bcodes(bcEdit).bcType
+            bcDialog = New dlgMkBarCode
+            bcDialog.nudWidth.Value = bcodes(bcEdit).Width
+            bcDialog.nudHeight.Value = bcodes(bcEdit).Height
+            bcDialog.nudDPI.Value = bcodes(bcEdit).DPI
+            bcDialog.chkLabel.Checked = bcodes(bcEdit).isLabeled
+            bcDialog.tbValue.Text = bcodes(bcEdit).Value
+            bcDialog.cbEncoding.SelectedIndex = bcodes(bcEdit).bcType
             ' The rotate combo holds each rotation at an even index, so rotType 1 selects index 2.
             ' The save below divides by 2 to map it back.
-            trg.cbRotate.SelectedIndex = bcodes(bcEdit).rotType * 2
-            trg.cbAlign.SelectedIndex = bcodes(bcEdit).Align
-            trg.cbLabelLocation.SelectedIndex = bcodes(bcEdit).lblLoc
+            bcDialog.cbRotate.SelectedIndex = bcodes(bcEdit).rotType * 2
+            bcDialog.cbAlign.SelectedIndex = bcodes(bcEdit).Align
+            bcDialog.cbLabelLocation.SelectedIndex = bcodes(bcEdit).lblLoc
 
 
-            op = trg.ShowDialog()
+            op = bcDialog.ShowDialog()
             If op = Windows.Forms.DialogResult.OK Then
                 RefreshPreviewBox.Visible = False
-                bcodes(bcEdit).DPI = trg.nudDPI.Value
-                bcodes(bcEdit).Image = trg.img
+                bcodes(bcEdit).DPI = bcDialog.nudDPI.Value
+                bcodes(bcEdit).Image = bcDialog.img
                 ' The rendered bitmap's pixel size is stored separately from the Width/Height
                 ' chosen in the dialog.
-                bcodes(bcEdit).imgWidth = trg.img.Width
-                bcodes(bcEdit).imgHeight = trg.img.Height
-                bcodes(bcEdit).Width = trg.nudWidth.Value
-                bcodes(bcEdit).Height = trg.nudHeight.Value
-                bcodes(bcEdit).isLabeled = trg.chkLabel.Checked
-                bcodes(bcEdit).Value = trg.tbValue.Text
-                bcodes(bcEdit).bcType = trg.cbEncoding.SelectedIndex
-                bcodes(bcEdit).rotType = trg.cbRotate.SelectedIndex / 2
-                bcodes(bcEdit).Align = trg.cbAlign.SelectedIndex
-                bcodes(bcEdit).lblLoc = trg.cbLabelLocation.SelectedIndex
+                bcodes(bcEdit).imgWidth = bcDialog.img.Width
+                bcodes(bcEdit).imgHeight = bcDialog.img.Height
+                bcodes(bcEdit).Width = bcDialog.nudWidth.Value
+                bcodes(bcEdit).Height = bcDialog.nudHeight.Value
+                bcodes(bcEdit).isLabeled = bcDialog.chkLabel.Checked
+                bcodes(bcEdit).Value = bcDialog.tbValue.Text
+                bcodes(bcEdit).bcType = bcDialog.cbEncoding.SelectedIndex
+                bcodes(bcEdit).rotType = bcDialog.cbRotate.SelectedIndex / 2
+                bcodes(bcEdit).Align = bcDialog.cbAlign.SelectedIndex
+                bcodes(bcEdit).lblLoc = bcDialog.cbLabelLocation.SelectedIndex
                 tsbtnEditBC.Checked = False
                 ismodified = True
                 stlblStatus.Text = ""
@@ -392,7 +392,7 @@ Partial Public Class frmMain
 
     Private Sub tsbtnEraseImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnEraseImage.Click
         Dim cons As Integer
-        Dim cons2 As Boolean
+        Dim ifound As Boolean
         If allowEvents = False Then
             MsgBox("Please select Department/Sign", MsgBoxStyle.OkOnly, "Error")
             Exit Sub
@@ -418,11 +418,11 @@ Partial Public Class frmMain
                 tsbtnEraseImage.Checked = False
                 Exit Sub
             End If
-            cons2 = False
+            ifound = False
             For cons = 0 To imgCnt - 1
-                If imgBoxs(cons).col = isignCol And imgBoxs(cons).row = isignRow Then cons2 = True
+                If imgBoxs(cons).col = isignCol And imgBoxs(cons).row = isignRow Then ifound = True
             Next cons
-            If cons2 = False Then
+            If ifound = False Then
                 tsbtnEraseImage.Checked = False
                 MsgBox("no images to erase on this label")
                 Exit Sub
@@ -439,7 +439,7 @@ Partial Public Class frmMain
 
     Private Sub tsbtnEditImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnEditImage.Click
         Dim cons As Integer
-        Dim cons2 As Boolean
+        Dim ifound As Boolean
         If allowEvents = False Then
             Exit Sub
         End If
@@ -462,11 +462,11 @@ Partial Public Class frmMain
                 tsbtnEditImage.Checked = False
                 Exit Sub
             End If
-            cons2 = False
+            ifound = False
             For cons = 0 To imgCnt - 1
-                If imgBoxs(cons).col = isignCol And imgBoxs(cons).row = isignRow Then cons2 = True
+                If imgBoxs(cons).col = isignCol And imgBoxs(cons).row = isignRow Then ifound = True
             Next cons
-            If cons2 = False Then
+            If ifound = False Then
                 tsbtnEditImage.Checked = False
                 MsgBox("no images to edit on this label")
                 Exit Sub
@@ -483,7 +483,7 @@ Partial Public Class frmMain
 
     Private Sub tsbtnMoveImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnMoveImage.Click
         Dim cons As Integer
-        Dim cons2 As Boolean
+        Dim ifound As Boolean
         If allowEvents = False Then
             Exit Sub
         End If
@@ -504,12 +504,12 @@ Partial Public Class frmMain
                 tsbtnMoveImage.Checked = False
                 Exit Sub
             End If
-            cons2 = False
+            ifound = False
             For cons = 0 To imgCnt - 1
-                If imgBoxs(cons).col = isignCol And imgBoxs(cons).row = isignRow Then cons2 = True
+                If imgBoxs(cons).col = isignCol And imgBoxs(cons).row = isignRow Then ifound = True
             Next cons
 
-            If cons2 = False Then
+            If ifound = False Then
                 tsbtnMoveImage.Checked = False
                 MsgBox("no images to move on this label")
                 Exit Sub
@@ -559,7 +559,7 @@ Partial Public Class frmMain
     End Sub
     '------------rtf move------------------------------
     Private Sub tsbtnMoveRtf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnMoveRtf.Click
-        Dim testVar As Boolean
+        Dim ifound As Boolean
         Dim cons As Integer
         If allowEvents = False Then
             Exit Sub
@@ -582,11 +582,11 @@ Partial Public Class frmMain
                 tsbtnMoveRtf.Checked = False
                 Exit Sub
             End If
-            testVar = False
+            ifound = False
             For cons = 0 To rtfCnt - 1
-                If (rtfs(cons).col = isignCol And rtfs(cons).row = isignRow) Then testVar = True
+                If (rtfs(cons).col = isignCol And rtfs(cons).row = isignRow) Then ifound = True
             Next cons
-            If testVar = False Then
+            If ifound = False Then
                 tsbtnMoveRtf.Checked = False
                 MsgBox("there is no text to erase on this label")
                 Exit Sub
@@ -605,7 +605,7 @@ Partial Public Class frmMain
 
     '-----------bc edit-------------
     Private Sub tsbtnEditBC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnEditBC.Click
-        Dim testVar As Boolean
+        Dim ifound As Boolean
         Dim cons As Integer
         If allowEvents = False Then
             Exit Sub
@@ -629,11 +629,11 @@ Partial Public Class frmMain
                 Exit Sub
             End If
 
-            testVar = False
+            ifound = False
             For cons = 0 To bcCnt - 1
-                If (bcodes(cons).col = isignCol And bcodes(cons).row = isignRow) Then testVar = True
+                If (bcodes(cons).col = isignCol And bcodes(cons).row = isignRow) Then ifound = True
             Next cons
-            If testVar = False Then
+            If ifound = False Then
                 tsbtnEditBC.Checked = False
                 MsgBox("no barcodes to edit on this label")
                 Exit Sub
@@ -652,7 +652,7 @@ Partial Public Class frmMain
 
     '---------bc move-------------
     Private Sub tsbtnMoveBC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnMoveBC.Click
-        Dim testVar As Boolean
+        Dim ifound As Boolean
         Dim cons As Integer
         If allowEvents = False Then
             MsgBox("Select a label first.")
@@ -676,11 +676,11 @@ Partial Public Class frmMain
                 tsbtnMoveBC.Checked = False
                 Exit Sub
             End If
-            testVar = False
+            ifound = False
             For cons = 0 To bcCnt - 1
-                If (bcodes(cons).col = isignCol And bcodes(cons).row = isignRow) Then testVar = True
+                If (bcodes(cons).col = isignCol And bcodes(cons).row = isignRow) Then ifound = True
             Next cons
-            If testVar = False Then
+            If ifound = False Then
                 tsbtnMoveBC.Checked = False
                 MsgBox("no barcodes to move on this label")
                 Exit Sub

@@ -473,20 +473,20 @@ Partial Public Class frmMain
             ' Use Loops to find Objects near the cursor
             If tsbtnEraseImage.Checked Or tsbtnEditImage.Checked Or tsbtnMoveImage.Checked Then
                 Dim tmpEdit As Integer = -1
-                PrintMarginRight = 100
+                nearestDist = 100
                 For i = 0 To imgCnt - 1
                     ' Only items on the current isignRow/isignCol are candidates. Items on other
                     ' positions are never picked, however close they are.
                     If imgBoxs(i).col = isignCol And imgBoxs(i).row = isignRow Then
                         ' Squared distance from the cursor to the item's top-left corner, in label
-                        ' units. PrintMarginRight holds the best distance so far and starts at
+                        ' units. nearestDist holds the best distance so far and starts at
                         ' 100, so only corners closer than 10 units qualify. For example, a cursor
                         ' at (12, 5) and a corner at (6, 13) give 36 + 64 = 100, which is not
                         ' below 100, so that item is not picked.
-                        PrintMarginBottom = ((x / scalefactor - imgBoxs(i).Left) ^ 2) + ((y / scalefactor - imgBoxs(i).Top) ^ 2)
-                        If PrintMarginBottom < PrintMarginRight Then
+                        itemDist = ((x / scalefactor - imgBoxs(i).Left) ^ 2) + ((y / scalefactor - imgBoxs(i).Top) ^ 2)
+                        If itemDist < nearestDist Then
                             tmpEdit = i
-                            PrintMarginRight = PrintMarginBottom
+                            nearestDist = itemDist
                         End If
                     End If
                 Next i
@@ -512,13 +512,13 @@ Partial Public Class frmMain
             ' and column. The selection is frozen while a barcode is being carried.
             If tsbtnEraseBC.Checked Or tsbtnEditBC.Checked Or tsbtnMoveBC.Checked Then
                 Dim tmpEdit As Integer = -1
-                PrintMarginRight = 100
+                nearestDist = 100
                 For i = 0 To bcCnt - 1
                     If bcodes(i).col = isignCol And bcodes(i).row = isignRow Then
-                        PrintMarginBottom = ((x / scalefactor - bcodes(i).Left) ^ 2) + ((y / scalefactor - bcodes(i).Top) ^ 2)
-                        If PrintMarginBottom < PrintMarginRight Then
+                        itemDist = ((x / scalefactor - bcodes(i).Left) ^ 2) + ((y / scalefactor - bcodes(i).Top) ^ 2)
+                        If itemDist < nearestDist Then
                             tmpEdit = i
-                            PrintMarginRight = PrintMarginBottom
+                            nearestDist = itemDist
                         End If
                     End If
                 Next i
@@ -539,13 +539,13 @@ Partial Public Class frmMain
             ' rtfEditChk is -2.
             If tsbtnEraseRtf.Checked Or tsbtnEditRtf.Checked Or tsbtnMoveRtf.Checked Then
                 Dim tmpEdit As Integer = -1
-                PrintMarginRight = 100
+                nearestDist = 100
                 For i = 0 To rtfCnt - 1
                     If rtfs(i).col = isignCol And rtfs(i).row = isignRow Then
-                        PrintMarginBottom = ((x / scalefactor - rtfs(i).Left) ^ 2) + ((y / scalefactor - rtfs(i).Top) ^ 2)
-                        If PrintMarginBottom < PrintMarginRight Then
+                        itemDist = ((x / scalefactor - rtfs(i).Left) ^ 2) + ((y / scalefactor - rtfs(i).Top) ^ 2)
+                        If itemDist < nearestDist Then
                             tmpEdit = i
-                            PrintMarginRight = PrintMarginBottom
+                            nearestDist = itemDist
                         End If
                     End If
                 Next i

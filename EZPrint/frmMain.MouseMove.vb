@@ -30,19 +30,18 @@ Partial Public Class frmMain
         End If
         'Check if inserted image on cell to PlaceHolder
         If tsbtnEraseImage.Checked Or tsbtnEditImage.Checked Or tsbtnMoveImage.Checked Then
-            ' PrintOffsetX and PrintOffsetY are reused here as scratch for squared distances.
-            ' Starting at 100 means only items whose top-left lies under 10 page units from the
-            ' cursor count. An item 6 across and 8 down scores 36 + 64 = 100, which does not beat
-            ' 100, so it is not picked. These fields no longer hold print offsets after a move.
-            PrintOffsetX = 100 : tmpI = -1
+            ' nearestDist and itemDist hold squared distances. Starting at 100 means only items
+            ' whose top-left lies under 10 page units from the cursor count. An item 6 across and
+            ' 8 down scores 36 + 64 = 100, which does not beat 100, so it is not picked.
+            nearestDist = 100 : tmpI = -1
             For i = 0 To imgCnt - 1
                 If imgBoxs(i).col = isignCol And imgBoxs(i).row = isignRow Then
                     ' Only items in the current cell (isignCol, isignRow) are scored. Distance is
                     ' to the item's top-left corner, in page units (pixels divided by
                     ' scalefactor).
-                    PrintOffsetY = CSng((e.X / scalefactor - imgBoxs(i).Left) ^ 2 + (e.Y / scalefactor - imgBoxs(i).Top) ^ 2)
-                    If PrintOffsetY < PrintOffsetX Then
-                        tmpI = i : PrintOffsetX = PrintOffsetY
+                    itemDist = CSng((e.X / scalefactor - imgBoxs(i).Left) ^ 2 + (e.Y / scalefactor - imgBoxs(i).Top) ^ 2)
+                    If itemDist < nearestDist Then
+                        tmpI = i : nearestDist = itemDist
                     End If
                 End If
             Next
@@ -68,12 +67,12 @@ Partial Public Class frmMain
         End If
         'Check if inserted Barcode on cell to PlaceHolder
         If tsbtnEraseBC.Checked Or tsbtnEditBC.Checked Or tsbtnMoveBC.Checked Then
-            PrintOffsetX = 100 : tmpI = -1
+            nearestDist = 100 : tmpI = -1
             For i = 0 To bcCnt - 1
                 If bcodes(i).col = isignCol And bcodes(i).row = isignRow Then
-                    PrintOffsetY = CSng((e.X / scalefactor - bcodes(i).Left) ^ 2 + (e.Y / scalefactor - bcodes(i).Top) ^ 2)
-                    If PrintOffsetY < PrintOffsetX Then
-                        tmpI = i : PrintOffsetX = PrintOffsetY
+                    itemDist = CSng((e.X / scalefactor - bcodes(i).Left) ^ 2 + (e.Y / scalefactor - bcodes(i).Top) ^ 2)
+                    If itemDist < nearestDist Then
+                        tmpI = i : nearestDist = itemDist
                     End If
                 End If
             Next
@@ -93,12 +92,12 @@ Partial Public Class frmMain
         End If
         'Check if inserted RTB on cell to PlaceHolder
         If tsbtnEraseRtf.Checked Or tsbtnEditRtf.Checked Or tsbtnMoveRtf.Checked Then
-            PrintOffsetX = 100 : tmpI = -1
+            nearestDist = 100 : tmpI = -1
             For i = 0 To rtfCnt - 1
                 If rtfs(i).col = isignCol And rtfs(i).row = isignRow Then
-                    PrintOffsetY = CSng((e.X / scalefactor - rtfs(i).Left) ^ 2 + (e.Y / scalefactor - rtfs(i).Top) ^ 2)
-                    If PrintOffsetY < PrintOffsetX Then
-                        tmpI = i : PrintOffsetX = PrintOffsetY
+                    itemDist = CSng((e.X / scalefactor - rtfs(i).Left) ^ 2 + (e.Y / scalefactor - rtfs(i).Top) ^ 2)
+                    If itemDist < nearestDist Then
+                        tmpI = i : nearestDist = itemDist
                     End If
                 End If
             Next

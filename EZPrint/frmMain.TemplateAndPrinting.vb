@@ -6,7 +6,7 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Public Sub initvars1(vnew As Boolean)
-        Dim scalehyt As Single
+        Dim rat As Single
         Dim fname As String
         Dim i As Integer
 
@@ -45,8 +45,8 @@ Partial Public Class frmMain
 
         ' Shrinks one side of the box so it keeps the image's aspect ratio, e.g. a 1200x600 image
         ' in a 400x400 box gives 400x200.
-        scalehyt = img.Width / picbox1.Width
-        If CSng(img.Height / picbox1.Height) > scalehyt Then
+        rat = img.Width / picbox1.Width
+        If CSng(img.Height / picbox1.Height) > rat Then
             picbox1.Width = picbox1.Height * img.Width / img.Height
         Else
             picbox1.Height = picbox1.Width * img.Height / img.Width

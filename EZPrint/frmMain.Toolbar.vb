@@ -30,23 +30,23 @@ Partial Public Class frmMain
                 isignRow = 1
 
                 Dim fstrm As New FileStream(ofDlg.FileName, FileMode.Open)
-                Dim bwrtr As New BinaryReader(fstrm)
+                Dim brdr As New BinaryReader(fstrm)
 
-                Dim x2 As String = bwrtr.ReadString
+                Dim deptName As String = brdr.ReadString
 
                 ' The department is matched by its display text. If no item matches, the current
                 ' selection stays.
                 For x = 0 To tscbDepts.Items.Count - 1
-                    If x2 = tscbDepts.Items(x).ToString Then
+                    If deptName = tscbDepts.Items(x).ToString Then
                         tscbDepts.SelectedIndex = x
                     End If
                 Next
 
-                tscbTemplates.Text = bwrtr.ReadString
+                tscbTemplates.Text = brdr.ReadString
 
-                Dim fileBcCnt As Integer = bwrtr.ReadInt32
-                Dim fileRtfCnt As Integer = bwrtr.ReadInt32
-                Dim fileImgCnt As Integer = bwrtr.ReadInt32
+                Dim fileBcCnt As Integer = brdr.ReadInt32
+                Dim fileRtfCnt As Integer = brdr.ReadInt32
+                Dim fileImgCnt As Integer = brdr.ReadInt32
 
                 ' The counts are checked against the array sizes before they are stored. The loops
                 ' below index bcodes, rtfs and imgBoxs directly, so a count larger than its array
@@ -55,7 +55,7 @@ Partial Public Class frmMain
                 If fileBcCnt < 0 OrElse fileBcCnt > bcodes.Length OrElse _
                    fileRtfCnt < 0 OrElse fileRtfCnt > rtfs.Length OrElse _
                    fileImgCnt < 0 OrElse fileImgCnt > imgBoxs.Length Then
-                    bwrtr.Close()
+                    brdr.Close()
                     MsgBox("This file is not a valid ezprint file")
                     Exit Sub
                 End If
@@ -69,53 +69,53 @@ Partial Public Class frmMain
                 ' must stay 16-bit or every later field will shift.
                 For x = 0 To bcCnt - 1
 
-                    bcodes(x).Align = bwrtr.ReadInt32
+                    bcodes(x).Align = brdr.ReadInt32
 
-                    bcodes(x).bcType = bwrtr.ReadInt32
+                    bcodes(x).bcType = brdr.ReadInt32
 
-                    bcodes(x).col = bwrtr.ReadInt16
+                    bcodes(x).col = brdr.ReadInt16
 
-                    bcodes(x).FontName = bwrtr.ReadString
+                    bcodes(x).FontName = brdr.ReadString
 
-                    bcodes(x).FontSize = bwrtr.ReadSingle
+                    bcodes(x).FontSize = brdr.ReadSingle
 
-                    bcodes(x).FontStyle = bwrtr.ReadInt32
+                    bcodes(x).FontStyle = brdr.ReadInt32
 
-                    bcodes(x).Height = bwrtr.ReadSingle
+                    bcodes(x).Height = brdr.ReadSingle
 
-                    bcodes(x).imgHeight = bwrtr.ReadInt32
+                    bcodes(x).imgHeight = brdr.ReadInt32
 
-                    bcodes(x).imgWidth = bwrtr.ReadInt32
+                    bcodes(x).imgWidth = brdr.ReadInt32
 
-                    bcodes(x).isLabeled = bwrtr.ReadBoolean
-
-
-                    bcodes(x).lblLoc = bwrtr.ReadInt32
-
-                    bcodes(x).rotType = bwrtr.ReadInt32
-
-                    bcodes(x).row = bwrtr.ReadInt16
-
-                    bcodes(x).Value = bwrtr.ReadString
-
-                    bcodes(x).Width = bwrtr.ReadSingle
-
-                    bcodes(x).Left = bwrtr.ReadSingle
-
-                    bcodes(x).Top = bwrtr.ReadSingle
+                    bcodes(x).isLabeled = brdr.ReadBoolean
 
 
-                    Dim imglen As Int64 = bwrtr.ReadInt64
+                    bcodes(x).lblLoc = brdr.ReadInt32
+
+                    bcodes(x).rotType = brdr.ReadInt32
+
+                    bcodes(x).row = brdr.ReadInt16
+
+                    bcodes(x).Value = brdr.ReadString
+
+                    bcodes(x).Width = brdr.ReadSingle
+
+                    bcodes(x).Left = brdr.ReadSingle
+
+                    bcodes(x).Top = brdr.ReadSingle
+
+
+                    Dim imglen As Int64 = brdr.ReadInt64
                     ' An image length is accepted only if that many bytes remain in the file. For
                     ' example, with a 5000-byte file at position 4200, a length of 900 is rejected
                     ' because only 800 bytes remain.
                     If imglen < 0 OrElse imglen > fstrm.Length - fstrm.Position Then
-                        bwrtr.Close()
+                        brdr.Close()
                         Throw New InvalidDataException("Image data length is out of range.")
                     End If
 
                     Dim mstm As New System.IO.MemoryStream
-                    Dim acbuf As Byte() = bwrtr.ReadBytes(imglen)
+                    Dim acbuf As Byte() = brdr.ReadBytes(imglen)
                     Call mstm.Write(acbuf, 0, imglen)
                     Call mstm.Seek(0, SeekOrigin.Begin)
 
@@ -124,37 +124,37 @@ Partial Public Class frmMain
                     ' DPI is read after the image bytes because save writes it after the PNG
                     ' block. Only barcodes carry a DPI; text and image records do not. mstm stays
                     ' open: GDI+ reads the image from its stream for as long as the image lives.
-                    bcodes(x).DPI = bwrtr.ReadInt32
+                    bcodes(x).DPI = brdr.ReadInt32
 
                 Next
 
                 For x = 0 To rtfCnt - 1
 
-                    rtfs(x).col = bwrtr.ReadInt16
+                    rtfs(x).col = brdr.ReadInt16
 
-                    rtfs(x).Height = bwrtr.ReadSingle
+                    rtfs(x).Height = brdr.ReadSingle
 
-                    rtfs(x).row = bwrtr.ReadInt16
-
-
-                    rtfs(x).Width = bwrtr.ReadSingle
+                    rtfs(x).row = brdr.ReadInt16
 
 
-                    rtfs(x).Left = bwrtr.ReadSingle
+                    rtfs(x).Width = brdr.ReadSingle
 
 
-                    rtfs(x).Top = bwrtr.ReadSingle
+                    rtfs(x).Left = brdr.ReadSingle
 
-                    rtfs(x).rtf = bwrtr.ReadString
 
-                    Dim imglen As Int64 = bwrtr.ReadInt64
+                    rtfs(x).Top = brdr.ReadSingle
+
+                    rtfs(x).rtf = brdr.ReadString
+
+                    Dim imglen As Int64 = brdr.ReadInt64
                     If imglen < 0 OrElse imglen > fstrm.Length - fstrm.Position Then
-                        bwrtr.Close()
+                        brdr.Close()
                         Throw New InvalidDataException("Image data length is out of range.")
                     End If
 
                     Dim mstm As New System.IO.MemoryStream
-                    Dim acbuf As Byte() = bwrtr.ReadBytes(imglen)
+                    Dim acbuf As Byte() = brdr.ReadBytes(imglen)
                     Call mstm.Write(acbuf, 0, imglen)
                     Call mstm.Seek(0, SeekOrigin.Begin)
 
@@ -167,31 +167,31 @@ Partial Public Class frmMain
 
                     ' Image boxes use their own field order (col, Height, Left, row, Top, Width),
                     ' which differs from the text records. It must match the save loop exactly.
-                    imgBoxs(x).col = bwrtr.ReadInt16
-                    imgBoxs(x).Height = bwrtr.ReadSingle
+                    imgBoxs(x).col = brdr.ReadInt16
+                    imgBoxs(x).Height = brdr.ReadSingle
 
-                    imgBoxs(x).Left = bwrtr.ReadSingle
-                    imgBoxs(x).row = bwrtr.ReadInt16
-                    imgBoxs(x).Top = bwrtr.ReadSingle
+                    imgBoxs(x).Left = brdr.ReadSingle
+                    imgBoxs(x).row = brdr.ReadInt16
+                    imgBoxs(x).Top = brdr.ReadSingle
 
-                    imgBoxs(x).Width = bwrtr.ReadSingle
+                    imgBoxs(x).Width = brdr.ReadSingle
                     'memory stream
 
-                    Dim imglen As Int64 = bwrtr.ReadInt64
+                    Dim imglen As Int64 = brdr.ReadInt64
                     If imglen < 0 OrElse imglen > fstrm.Length - fstrm.Position Then
-                        bwrtr.Close()
+                        brdr.Close()
                         Throw New InvalidDataException("Image data length is out of range.")
                     End If
 
                     Dim mstm As New System.IO.MemoryStream
-                    Dim acbuf As Byte() = bwrtr.ReadBytes(imglen)
+                    Dim acbuf As Byte() = brdr.ReadBytes(imglen)
                     Call mstm.Write(acbuf, 0, imglen)
                     Call mstm.Seek(0, SeekOrigin.Begin)
 
                     imgBoxs(x).Image = Image.FromStream(mstm)
                 Next
 
-                bwrtr.Close()
+                brdr.Close()
                 ismodified = False
 
             Else

@@ -114,10 +114,8 @@ Partial Public Class frmMain
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
 
-    Private PrintMarginRight As Single
-    Private PrintMarginBottom As Single
-    Private PrintOffsetX As Single
-    Private PrintOffsetY As Single
+    Private nearestDist As Single
+    Private itemDist As Single
 
     ''' <summary>
     ''' Auto lets the runtime pick the Unicode or ANSI entry point of ShellExecute.
