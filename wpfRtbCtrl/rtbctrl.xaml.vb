@@ -82,9 +82,7 @@ Public Class wpfRtb
         Return stream
     End Function
     Public Function getUIImg() As MemoryStream
-        Dim tmpStream As MemoryStream
-        tmpStream = UIImg(mainRTB)
-        Return tmpStream
+        Return UIImg(mainRTB)
     End Function
     Public Function UIImg(ByVal elemnt As FrameworkElement) As MemoryStream
         Dim width As Double = elemnt.ActualWidth
@@ -322,7 +320,7 @@ Public Class wpfRtb
         RaiseEvent pkeyDown(sender, e)
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnSuperscript.Click
         Dim tr As New TextRange(mainRTB.Selection.Start, mainRTB.Selection.End)
         If tr.Text.Length > 0 Then
             tr.ApplyPropertyValue(Inline.BaselineAlignmentProperty, BaselineAlignment.Superscript)
@@ -331,7 +329,7 @@ Public Class wpfRtb
         End If
         mainRTB.Focus()
     End Sub
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button2.Click
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnNormal.Click
         Dim tr As New TextRange(mainRTB.Selection.Start, mainRTB.Selection.End)
         If tr.Text.Length > 0 Then
             tr.ApplyPropertyValue(Inline.BaselineAlignmentProperty, BaselineAlignment.Baseline)
@@ -341,7 +339,7 @@ Public Class wpfRtb
         mainRTB.Focus()
 
     End Sub
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Button3.Click
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnSubscript.Click
         Dim tr As New TextRange(mainRTB.Selection.Start, mainRTB.Selection.End)
         If tr.Text.Length > 0 Then
             tr.ApplyPropertyValue(Inline.BaselineAlignmentProperty, BaselineAlignment.Subscript)
@@ -435,18 +433,18 @@ Public Class wpfRtb
             cm.Items.Insert(rowCtr, sep1)
             rowCtr += 1
 
-            Dim db2 As Windows.Controls.MenuItem
-            db2 = New Windows.Controls.MenuItem()
-            db2.Header = "Add to Dictionary"
+            Dim miAddToDictionary As Windows.Controls.MenuItem
+            miAddToDictionary = New Windows.Controls.MenuItem()
+            miAddToDictionary.Header = "Add to Dictionary"
             ' The range is stored now because the caret can move before the click.
             ' addtodictionarysub writes this text out.
             cmTR = mainRTB.GetSpellingErrorRange(mainRTB.CaretPosition)
-            db2.Command = EditingCommands.IgnoreSpellingError
-            db2.CommandTarget = mainRTB
+            miAddToDictionary.Command = EditingCommands.IgnoreSpellingError
+            miAddToDictionary.CommandTarget = mainRTB
             ' Besides the command, which drops the underline for this session, the click appends
             ' the word to the file at dictpath. setDictPath must have been called first.
-            AddHandler db2.Click, AddressOf addtodictionarysub
-            cm.Items.Insert(rowCtr, db2)
+            AddHandler miAddToDictionary.Click, AddressOf addtodictionarysub
+            cm.Items.Insert(rowCtr, miAddToDictionary)
             rowCtr += 1
 
 
@@ -467,12 +465,12 @@ Public Class wpfRtb
             sep3 = New Windows.Controls.Separator
             cm.Items.Insert(rowCtr, sep3)
             rowCtr += 1
-            Dim db4 As Windows.Controls.MenuItem
-            db4 = New Windows.Controls.MenuItem()
-            db4.Header = "Ignore All"
-            db4.Command = EditingCommands.IgnoreSpellingError
-            db4.CommandTarget = mainRTB
-            cm.Items.Insert(rowCtr, db4)
+            Dim miIgnoreAll As Windows.Controls.MenuItem
+            miIgnoreAll = New Windows.Controls.MenuItem()
+            miIgnoreAll.Header = "Ignore All"
+            miIgnoreAll.Command = EditingCommands.IgnoreSpellingError
+            miIgnoreAll.CommandTarget = mainRTB
+            cm.Items.Insert(rowCtr, miIgnoreAll)
             rowCtr += 1
 
             Dim sep4 As Windows.Controls.Separator
