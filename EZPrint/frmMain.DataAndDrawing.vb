@@ -101,19 +101,14 @@ Partial Public Class frmMain
 
     End Function
     Private Sub ScreenUpdate()
-        Dim pn As Pen
-        Dim jFormat As ImageFormat
         Dim stfont As Font
         Dim tsignNum As Integer
         Dim symaxsign As Short
-        Dim w, h As Integer
 
         ' The background is reloaded from disk on each redraw, so elements drawn onto the previous
         ' copy do not pile up. The previous copy and its Graphics are disposed first.
         If allowEvents = True Then
-            pn = New Pen(Color.Black, 0.001)
-            jFormat = New ImageFormat(ImageFormat.Jpeg.Guid)
-            stfont = New Font("Ariel", 10)
+            stfont = New Font("Arial", 10)
             If grText IsNot Nothing Then grText.Dispose()
             If picbox1.Image IsNot Nothing Then picbox1.Image.Dispose()
             img = Image.FromFile(Application.StartupPath & "/bgimages/" & CStr(dsproducts.Tables("products").Rows(productindex).Item("bgimage")))
@@ -397,7 +392,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub tbtest_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbtest.KeyPress
         ' Escape hides the box.
-        If e.KeyChar = Chr(27) Then
+        If e.KeyChar = ChrW(Keys.Escape) Then
             tbtest.Visible = False
         End If
         If e.KeyChar = "p" Then

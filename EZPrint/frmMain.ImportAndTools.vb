@@ -27,12 +27,11 @@ Partial Public Class frmMain
 
         ofDlg.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.Desktop
         If ofDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            strSrcImages = ofDlg.FileName.ToString
-            dproducts = FetchProductData(-1, ofDlg.FileName.ToString)
-            dsin = FetchDeptData(ofDlg.FileName.ToString)
+            dproducts = FetchProductData(-1, ofDlg.FileName)
+            dsin = FetchDeptData(ofDlg.FileName)
             cntImported = 0
             'get source images directory
-            strSrcImages = ofDlg.FileName.ToString  'temp var while stripping path
+            strSrcImages = ofDlg.FileName
             ' Cuts the file name off the selected path to leave its folder with a trailing
             ' separator, e.g. "C:\data\labels.mdb" becomes "C:\data\".
             strSrcImages = strSrcImages.Substring(0, strSrcImages.Length - ofDlg.SafeFileName.Length)
@@ -40,7 +39,7 @@ Partial Public Class frmMain
             strSrcImages = strSrcImages & "bgimages\"
 
             'get dest database
-            strDstImages = Application.StartupPath.ToString & "\ezprint.mdb"
+            strDstImages = Application.StartupPath & "\ezprint.mdb"
 
             'open a new connection
             connStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDstImages _
@@ -52,7 +51,7 @@ Partial Public Class frmMain
             OleDbConnection1.Open()
 
             'get dest images directory
-            strDstImages = Application.StartupPath.ToString & "\bgimages\"
+            strDstImages = Application.StartupPath & "\bgimages\"
 
             '----- import departments(first)
 
@@ -116,7 +115,7 @@ Partial Public Class frmMain
                     ' The hash is taken from the copied file in the destination folder, so the
                     ' FileCopy above must run first. It is added last to line up with the last
                     ' column name.
-                    productParams.Add(md5sum(Application.StartupPath.ToString & "\bgimages\" & dproducts.Tables("products").Rows(cons2).Item("bgimage").ToString))
+                    productParams.Add(md5sum(Application.StartupPath & "\bgimages\" & dproducts.Tables("products").Rows(cons2).Item("bgimage").ToString))
                     strSQLIns = "insert into products (" & strProductRecs & ") values (" & strProductVals & ")"
                     Dim sqlcmd As New OleDbCommand(strProductCMD, OleDbConnection1)
                     sqlcmd.Parameters.AddWithValue("@product", dproducts.Tables("products").Rows(cons2).Item("product").ToString)
@@ -291,7 +290,7 @@ Partial Public Class frmMain
             xrtfDialog.rtf = rtfs(rtfEdit).rtf
             xrtfDialog.imgHeight = rtfs(rtfEdit).Height
             xrtfDialog.imgWidth = rtfs(rtfEdit).Width
-            xrtfDialog.dictpath = Application.StartupPath.ToString & "\ezprint.lex"
+            xrtfDialog.dictpath = Application.StartupPath & "\ezprint.lex"
             xrtfDialog.tbPosLeft.Text = rtfs(rtfEdit).Left
             xrtfDialog.tbPosTop.Text = rtfs(rtfEdit).Top
             xrtfDialog.tbSizeHeight.Text = rtfs(rtfEdit).Height

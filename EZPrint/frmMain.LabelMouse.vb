@@ -1,8 +1,6 @@
 Option Explicit On
 
 Imports System.Drawing.Imaging
-Imports EZPrint.DesignerClass
-Imports EZPrint.Mkport
 Imports Microsoft.Win32.Registry
 Imports Microsoft.Win32
 Imports System.Drawing.Printing

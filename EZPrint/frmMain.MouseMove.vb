@@ -7,10 +7,6 @@ Imports System.Drawing.Printing
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    'list of inserted images
-
-    'Required by the Windows Form Designer
-
     Private Sub picbox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picbox1.MouseMove
         Dim i, tmpI As Integer
         ' Mouse moves are ignored until allowEvents is set.

@@ -154,10 +154,7 @@ Partial Public Class frmMain
             ' "FF".
             sb.Append(String.Format("{0:X2}", b))
         Next
-        Dim mymd5 As String
-        mymd5 = sb.ToString()
-
-        Return mymd5
+        Return sb.ToString()
 
     End Function
 
@@ -195,8 +192,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub frmMain_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        ' Character 27 is Escape, which hides the tbtest box.
-        If AscW(e.KeyChar) = 27 Then
+        ' Escape hides the tbtest box.
+        If e.KeyChar = ChrW(Keys.Escape) Then
             tbtest.Visible = False
         End If
         If e.KeyChar = "p" Then
