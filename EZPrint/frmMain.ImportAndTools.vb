@@ -38,11 +38,8 @@ Partial Public Class frmMain
 
             strSrcImages = strSrcImages & "bgimages\"
 
-            'get dest database
-            strDstImages = Application.StartupPath & "\ezprint.mdb"
-
-            'open a new connection
-            connStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strDstImages _
+            'open a new connection to the dest database
+            connStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strfn _
             & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
 
 
@@ -59,16 +56,16 @@ Partial Public Class frmMain
                 ' Departments are replaced by indx: each source row deletes any existing row with
                 ' that indx, then inserts it again.
                 strDeptCMD = "delete from departments where indx = ?"
-                Dim sqlcmd7 As New OleDbCommand(strDeptCMD, OleDbConnection1)
-                sqlcmd7.Parameters.AddWithValue("@indx", dsin.Tables("departments").Rows(cons).Item("indx"))
-                sqlcmd7.ExecuteNonQuery()
+                Dim sqlDeptDelete As New OleDbCommand(strDeptCMD, OleDbConnection1)
+                sqlDeptDelete.Parameters.AddWithValue("@indx", dsin.Tables("departments").Rows(cons).Item("indx"))
+                sqlDeptDelete.ExecuteNonQuery()
 
                 strDeptCMD = "insert into departments (indx, deptname) values (?, ?)"
 
-                Dim sqlcmd8 As New OleDbCommand(strDeptCMD, OleDbConnection1)
-                sqlcmd8.Parameters.AddWithValue("@indx", dsin.Tables("departments").Rows(cons).Item("indx"))
-                sqlcmd8.Parameters.AddWithValue("@deptname", dsin.Tables("departments").Rows(cons).Item("deptname").ToString)
-                sqlcmd8.ExecuteNonQuery()
+                Dim sqlDeptInsert As New OleDbCommand(strDeptCMD, OleDbConnection1)
+                sqlDeptInsert.Parameters.AddWithValue("@indx", dsin.Tables("departments").Rows(cons).Item("indx"))
+                sqlDeptInsert.Parameters.AddWithValue("@deptname", dsin.Tables("departments").Rows(cons).Item("deptname").ToString)
+                sqlDeptInsert.ExecuteNonQuery()
 
             Next
 
@@ -117,18 +114,18 @@ Partial Public Class frmMain
                     ' column name.
                     productParams.Add(md5sum(Application.StartupPath & "\bgimages\" & dproducts.Tables("products").Rows(cons2).Item("bgimage").ToString))
                     strSQLIns = "insert into products (" & strProductRecs & ") values (" & strProductVals & ")"
-                    Dim sqlcmd As New OleDbCommand(strProductCMD, OleDbConnection1)
-                    sqlcmd.Parameters.AddWithValue("@product", dproducts.Tables("products").Rows(cons2).Item("product").ToString)
-                    Dim sqlcmd2 As New OleDbCommand(strSQLIns, OleDbConnection1)
+                    Dim sqlProductDelete As New OleDbCommand(strProductCMD, OleDbConnection1)
+                    sqlProductDelete.Parameters.AddWithValue("@product", dproducts.Tables("products").Rows(cons2).Item("product").ToString)
+                    Dim sqlProductInsert As New OleDbCommand(strSQLIns, OleDbConnection1)
                     ' OleDb binds "?" placeholders by position, not by name. The order of
                     ' productParams must therefore match strProductRecs exactly.
                     For Each productParam As Object In productParams
-                        sqlcmd2.Parameters.AddWithValue("?", productParam)
+                        sqlProductInsert.Parameters.AddWithValue("?", productParam)
                     Next
                     ' The existing record with the same product key is deleted before the insert,
                     ' so a re-import replaces the row instead of duplicating it.
-                    sqlcmd.ExecuteNonQuery()
-                    sqlcmd2.ExecuteNonQuery()
+                    sqlProductDelete.ExecuteNonQuery()
+                    sqlProductInsert.ExecuteNonQuery()
                     cntImported = cntImported + 1
                 End If
             Next cons2
