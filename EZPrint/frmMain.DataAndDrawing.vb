@@ -1,5 +1,4 @@
 Imports Microsoft.VisualBasic
-Imports System.Drawing.Imaging
 Imports System.Drawing.Printing
 Imports BarcodeLib
 Imports System.Data.OleDb
